@@ -422,7 +422,7 @@ Partial Class Form1
         '
         Me.txtDsc.DialogFilter = "All files (*.*)|*.*"
         Me.txtDsc.DialogInitDir = "C:\"
-        Me.txtDsc.DropType = Syreza.TextBoxBrowser.tDrop.All
+        Me.txtDsc.DropType = Syreza.TextBoxBrowser.tDrop.Folder
         Me.txtDsc.ErrorColor = System.Drawing.Color.Empty
         Me.txtDsc.FileDialogTitle = "ファイル選択"
         Me.txtDsc.FileDrop = True
@@ -437,7 +437,7 @@ Partial Class Form1
         '
         Me.txtBad.DialogFilter = "All files (*.*)|*.*"
         Me.txtBad.DialogInitDir = "C:\"
-        Me.txtBad.DropType = Syreza.TextBoxBrowser.tDrop.All
+        Me.txtBad.DropType = Syreza.TextBoxBrowser.tDrop.Folder
         Me.txtBad.ErrorColor = System.Drawing.Color.Empty
         Me.txtBad.FileDialogTitle = "ファイル選択"
         Me.txtBad.FileDrop = True
@@ -452,7 +452,7 @@ Partial Class Form1
         '
         Me.txtLog.DialogFilter = "All files (*.*)|*.*"
         Me.txtLog.DialogInitDir = "C:\"
-        Me.txtLog.DropType = Syreza.TextBoxBrowser.tDrop.All
+        Me.txtLog.DropType = Syreza.TextBoxBrowser.tDrop.Folder
         Me.txtLog.ErrorColor = System.Drawing.Color.Empty
         Me.txtLog.FileDialogTitle = "ファイル選択"
         Me.txtLog.FileDrop = True
@@ -483,7 +483,7 @@ Partial Class Form1
         '
         Me.txtDat.DialogFilter = "All files (*.*)|*.*"
         Me.txtDat.DialogInitDir = "C:\"
-        Me.txtDat.DropType = Syreza.TextBoxBrowser.tDrop.All
+        Me.txtDat.DropType = Syreza.TextBoxBrowser.tDrop.Folder
         Me.txtDat.ErrorColor = System.Drawing.Color.Empty
         Me.txtDat.FileDialogTitle = "ファイル選択"
         Me.txtDat.FileDrop = True

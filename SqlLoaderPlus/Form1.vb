@@ -32,10 +32,10 @@ Public Class Form1
                 .Columns.Add("コメント")
             End With
 
-            txtDat.DropType = Syreza.TextBoxBrowser.tDrop.Directory
-            txtDsc.DropType = Syreza.TextBoxBrowser.tDrop.Directory
-            txtLog.DropType = Syreza.TextBoxBrowser.tDrop.Directory
-            txtBad.DropType = Syreza.TextBoxBrowser.tDrop.Directory
+            txtDat.DropType = Syreza.TextBoxBrowser.tDrop.Folder
+            txtDsc.DropType = Syreza.TextBoxBrowser.tDrop.Folder
+            txtLog.DropType = Syreza.TextBoxBrowser.tDrop.Folder
+            txtBad.DropType = Syreza.TextBoxBrowser.tDrop.Folder
 
             Me.NotifyIcon = FormEx.TaskIconType.Alert
             Me.NotifyIconMenu = cmsTaskTray

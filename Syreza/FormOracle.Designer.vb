@@ -90,7 +90,7 @@ Partial Class FormOracle
         'txtUser
         '
         Me.txtUser.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.txtUser.FormatCase = TextBoxEx.FormatCases.toUpper
+        Me.txtUser.FormatCase = TextBoxEx.FormatCases.Upper
         Me.txtUser.FormatPattern = Nothing
         Me.txtUser.FormatTAB = True
         Me.txtUser.ImeMode = System.Windows.Forms.ImeMode.Off

@@ -52,7 +52,7 @@ Partial Public Class FormOraclePath
         '
         Me.txtSqlLoader.DialogFilter = "All files (*.*)|*.*"
         Me.txtSqlLoader.DialogInitDir = "C:\"
-        Me.txtSqlLoader.DropType = Syreza.TextBoxBrowser.tDrop.Text
+        Me.txtSqlLoader.DropType = Syreza.TextBoxBrowser.tDrop.File
         Me.txtSqlLoader.ErrorColor = System.Drawing.Color.White
         Me.txtSqlLoader.FileDialogTitle = "ファイル選択"
         Me.txtSqlLoader.FileDrop = True
@@ -76,7 +76,7 @@ Partial Public Class FormOraclePath
         '
         Me.txtSqlPlusW.DialogFilter = "All files (*.*)|*.*"
         Me.txtSqlPlusW.DialogInitDir = "C:\"
-        Me.txtSqlPlusW.DropType = Syreza.TextBoxBrowser.tDrop.Text
+        Me.txtSqlPlusW.DropType = Syreza.TextBoxBrowser.tDrop.File
         Me.txtSqlPlusW.ErrorColor = System.Drawing.Color.White
         Me.txtSqlPlusW.FileDialogTitle = "ファイル選択"
         Me.txtSqlPlusW.FileDrop = True
@@ -100,7 +100,7 @@ Partial Public Class FormOraclePath
         '
         Me.txtTnsNames.DialogFilter = "All files (*.*)|*.*"
         Me.txtTnsNames.DialogInitDir = "C:\"
-        Me.txtTnsNames.DropType = Syreza.TextBoxBrowser.tDrop.Text
+        Me.txtTnsNames.DropType = Syreza.TextBoxBrowser.tDrop.File
         Me.txtTnsNames.ErrorColor = System.Drawing.Color.White
         Me.txtTnsNames.FileDialogTitle = "ファイル選択"
         Me.txtTnsNames.FileDrop = True
@@ -124,7 +124,7 @@ Partial Public Class FormOraclePath
         '
         Me.txtSqlPlus.DialogFilter = "All files (*.*)|*.*"
         Me.txtSqlPlus.DialogInitDir = "C:\"
-        Me.txtSqlPlus.DropType = Syreza.TextBoxBrowser.tDrop.Text
+        Me.txtSqlPlus.DropType = Syreza.TextBoxBrowser.tDrop.File
         Me.txtSqlPlus.ErrorColor = System.Drawing.Color.White
         Me.txtSqlPlus.FileDialogTitle = "ファイル選択"
         Me.txtSqlPlus.FileDrop = True

@@ -23,19 +23,19 @@ Public Class FormOraclePath
                 txtSqlPlusW.Text = .SqlPlusW
             End With
 
-            txtTnsNames.DropType = TextBoxBrowser.tDrop.Text
+            txtTnsNames.DropType = TextBoxBrowser.tDrop.File
             With txtSqlLoader
-                .DropType = TextBoxBrowser.tDrop.Text
+                .DropType = TextBoxBrowser.tDrop.File
                 .FileDropFilter = "exe"
                 .DialogFilter = "実行ファイル (*.exe)|*.exe"
             End With
             With txtSqlPlusW
-                .DropType = TextBoxBrowser.tDrop.Text
+                .DropType = TextBoxBrowser.tDrop.File
                 .FileDropFilter = "exe"
                 .DialogFilter = "実行ファイル (*.exe)|*.exe"
             End With
             With txtSqlPlus
-                .DropType = TextBoxBrowser.tDrop.Text
+                .DropType = TextBoxBrowser.tDrop.File
                 .FileDropFilter = "exe"
                 .DialogFilter = "実行ファイル (*.exe)|*.exe"
             End With

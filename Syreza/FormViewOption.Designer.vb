@@ -54,7 +54,7 @@ Partial Class FormViewOption
         'txtOutputDir
         '
         Me.txtOutputDir.DialogInitDir = "C:\"
-        Me.txtOutputDir.DropType = TextBoxBrowser.tDrop.txtFolder
+        Me.txtOutputDir.DropType = TextBoxBrowser.tDrop.Folder
         Me.txtOutputDir.ErrorColor = System.Drawing.Color.White
         Me.txtOutputDir.FolderDialogTitle = "フォルダ選択"
         Me.txtOutputDir.Location = New System.Drawing.Point(105, 10)

@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports System.Text
 
-Friend Module mdlOracle
+Public Module mdlOracle
 
 #Region "定数・変数"
 #Region "定数"
