@@ -538,9 +538,9 @@ Public Class Form1
                     sb.Append(typTable(i).COLUMN_NAME)
             End Select
 
-            sb.AppendLine(" || ',' || ")
+            sb.Append(" || ',' || " & vbCrLf)
         Next
-        ' Each column adds " || ',' || " (11 characters) plus the line break from AppendLine (2),
+        ' Each column adds " || ',' || " (11 characters) plus the CR LF line break (2),
         ' so removing 13 characters drops only the separator after the last column. typTable
         ' always has at least one element, so there is always one separator to remove.
         sb.Remove(sb.Length - 13, 13)
@@ -830,7 +830,7 @@ Public Class Form1
             End If
 
             ' "sSQL" is the column alias given in Make_SQL_DAT.
-            sb.AppendLine(IsNothingEx(rs.Fields("sSQL").Value, ""))
+            sb.Append(IsNothingEx(rs.Fields("sSQL").Value, "") & vbCrLf)
             i = i + 1
             rs.MoveNext()
         Loop

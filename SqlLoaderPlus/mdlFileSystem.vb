@@ -373,6 +373,9 @@ Module mdlFileSystem
             If bCrlf = True Then
                 sTmpText = sTmpText & ControlChars.CrLf
             End If
+            ' The files are for Windows tools, so every line ends in CR LF, also where
+            ' AppendLine gave LF alone.
+            sTmpText = Replace(Replace(sTmpText, ControlChars.CrLf, ControlChars.Lf), ControlChars.Lf, ControlChars.CrLf)
 
             ' Encoding.Default is the system ANSI code page. FS_ReadText uses the same encoding,
             ' so text written here reads back the same way on the same machine.
