@@ -1,0 +1,106 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs a test body on an STA thread of its own, as the program runs, and answers the forms and
+''' message boxes that open there, step by step, from a timer on that thread.
+''' </summary>
+Friend Class UI
+
+    Private ReadOnly Steps As New Queue(Of Func(Of Form, Boolean))
+    Private ReadOnly Busy As New HashSet(Of Form)
+    Private ReadOnly Always As New List(Of Func(Of Form, Boolean))
+    Private Failure As Exception
+    ''' <summary>The texts of the message boxes answered, in order.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    ''' <summary>A step gets the newest visible form and returns True when it has handled it.</summary>
+    Public Sub Answer(ByVal oStep As Func(Of Form, Boolean))
+        Steps.Enqueue(oStep)
+    End Sub
+
+    ''' <summary>A handler tried on every form that the next step does not take.</summary>
+    Public Sub AnswerAlways(ByVal oStep As Func(Of Form, Boolean))
+        Always.Add(oStep)
+    End Sub
+
+    ''' <summary>Answers the next message box with the button whose text starts with sButton.</summary>
+    Public Sub AnswerMessage(ByVal sButton As String)
+        Answer(Function(f) PressMessage(f, sButton))
+    End Sub
+
+    ''' <summary>Closes the first-start version form whenever it opens.</summary>
+    Public Sub CloseVersionForm()
+        AnswerAlways(Function(f) TypeOf f Is Syreza.FormVersion AndAlso Press(f, CType(f, Syreza.FormVersion).btnClose))
+    End Sub
+
+    Public Function PressMessage(ByVal f As Form, ByVal sButton As String) As Boolean
+        If f.GetType.Name <> "MessageBoxForm" Then Return False
+        Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+        For Each oButton As Button In f.Controls.OfType(Of Button)()
+            If oButton.Text.StartsWith(sButton) Then Return Press(f, oButton)
+        Next
+        Throw New Exception("no button " & sButton & " in message " & Messages.Last)
+    End Function
+
+    ''' <summary>Clicks a button once the timer tick has returned; the form waits till then.</summary>
+    Public Function Press(ByVal f As Form, ByVal oButton As Button) As Boolean
+        Return Later(f, Sub() oButton.PerformClick())
+    End Function
+
+    Public Function Later(ByVal f As Form, ByVal oAction As Action) As Boolean
+        Busy.Add(f)
+        f.BeginInvoke(Sub()
+                          Try
+                              oAction()
+                          Catch ex As Exception
+                              Failure = ex
+                          Finally
+                              Busy.Remove(f)
+                          End Try
+                      End Sub)
+        Return True
+    End Function
+
+    Private Sub Tick()
+        Try
+            Dim oForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso Not Busy.Contains(f))
+            If oForm Is Nothing Then Exit Sub
+            If Steps.Count > 0 AndAlso Steps.Peek()(oForm) Then
+                Steps.Dequeue()
+            Else
+                For Each oStep In Always
+                    If oStep(oForm) Then Exit For
+                Next
+            End If
+        Catch ex As Exception
+            Failure = ex
+        End Try
+    End Sub
+
+    ''' <summary>Runs the body and fails when it throws, when a step throws or when it hangs.</summary>
+    Public Sub Run(ByVal oBody As Action, Optional ByVal iSeconds As Integer = 60)
+        Dim oThread As New Thread(Sub()
+                                      Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 150}
+                                      AddHandler oTimer.Tick, AddressOf Tick
+                                      oTimer.Start()
+                                      Try
+                                          oBody()
+                                      Catch ex As Exception
+                                          Failure = ex
+                                      End Try
+                                      oTimer.Stop()
+                                  End Sub)
+        oThread.IsBackground = True
+        oThread.SetApartmentState(ApartmentState.STA)
+        oThread.Start()
+        Dim dEnd As Date = Now.AddSeconds(iSeconds)
+        Do Until oThread.Join(100)
+            If Failure IsNot Nothing OrElse Now > dEnd Then Exit Do
+        Loop
+        If Failure IsNot Nothing Then Throw New Exception("UI failed: " & Failure.ToString, Failure)
+        If oThread.IsAlive Then Throw New TimeoutException("UI still waiting; steps left: " & Steps.Count & "; open: " & _
+            String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & " " & f.Text)) & "; messages: " & String.Join(" / ", Messages))
+        If Steps.Count > 0 Then Throw New Exception(Steps.Count & " steps were not reached")
+    End Sub
+
+End Class
