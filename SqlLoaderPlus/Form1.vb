@@ -712,7 +712,9 @@ Public Class Form1
                     '------------------------------------------------------------------------------------------------------------------------
                     '-- 上記以外は未サポート
                 Case Else
-                    lRes = MsgBox("未サポートの型を検出しました。" & vbNewLine & psTable & "." & typTable(c).COLUMN_NAME & "(" & typTable(c).DATA_TYPE & ")" & vbNewLine & "処理を続行しますか？", MsgBoxStyle.DefaultButton1 Or MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "SqlLoader支援")
+                    ' Get_Table runs on the BackgroundWorker, so the question is asked on the form's
+                    ' thread, where the progress dialog runs.
+                    lRes = Me.Invoke(Function() MsgBox("未サポートの型を検出しました。" & vbNewLine & psTable & "." & typTable(c).COLUMN_NAME & "(" & typTable(c).DATA_TYPE & ")" & vbNewLine & "処理を続行しますか？", MsgBoxStyle.DefaultButton1 Or MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "SqlLoader支援"))
                     ' Answering No stops reading the remaining columns, but the function still
                     ' returns True with the columns collected so far, including this unsupported
                     ' one.
