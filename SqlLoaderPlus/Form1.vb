@@ -500,7 +500,7 @@ Public Class Form1
             ' After a cancel, the folder is not opened. The dialog is closed in both cases.
             If e.Cancelled = True Then
             ElseIf chkOpenFolder.Checked Then
-                Process.Start(txtDat.Text)
+                Start_Shell(txtDat.Text)
             End If
 
             frmDialog.Close()

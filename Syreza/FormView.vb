@@ -351,7 +351,7 @@ Public Class FormView
 
         'ファイル生成後起動
         Try
-            Call Process.Start(strFileName)
+            Call Start_Shell(strFileName)
         Catch ex As Exception
             ' Falls back to Notepad when no program is associated with the file type.
             Call Process.Start("notepad.exe", strFileName)

@@ -36,6 +36,14 @@ Public Module mdlSystem
         Next
         Return ""
     End Function
+    ''' <summary>
+    ''' Opens a file or folder with the program that the desktop gives it, as Process.Start(path)
+    ''' does on Windows. Mono hands that to no program, so elsewhere xdg-open is started with it.
+    ''' </summary>
+    Public Function Start_Shell(ByVal sPath As String) As Process
+        If Environment.OSVersion.Platform <> PlatformID.Unix Then Return Process.Start(sPath)
+        Return Process.Start(New ProcessStartInfo("xdg-open", """" & sPath & """") With {.UseShellExecute = False})
+    End Function
 #End Region
 
 #Region " iniファイル "

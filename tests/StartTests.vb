@@ -86,7 +86,7 @@ Public Class StartTests
                    End Sub)
         RunMain(ui)
         Dim ui2 As New UI
-        StartMain(ui2)
+        StartMain(ui2, False, True)
         Dim sRead As String = ""
         OnMain(ui2, Sub(f)
                         sRead = String.Join("|", f.txtDat.Text, f.txtLog.Text, f.txtFormat_Date.Text, f.txtFormat_Time.Text, f.rdbTruncate.Checked, f.rdbInsert.Checked, _

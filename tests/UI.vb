@@ -77,29 +77,77 @@ Friend Class UI
         End Try
     End Sub
 
-    ''' <summary>Runs the body and fails when it throws, when a step throws or when it hangs.</summary>
-    Public Sub Run(ByVal oBody As Action, Optional ByVal iSeconds As Integer = 60)
+    ''' <summary>Sends a window message (a key going down, a typed character) to a control, as the keyboard does.</summary>
+    Public Shared Sub Send(ByVal oControl As Control, ByVal iMsg As Integer, ByVal iParam As Integer)
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oControl, {Message.Create(oControl.Handle, iMsg, New IntPtr(iParam), IntPtr.Zero)})
+    End Sub
+
+    ''' <summary>Types the text into the control, a WM_CHAR a character.</summary>
+    Public Shared Sub Type(ByVal oControl As Control, ByVal sText As String)
+        For Each c As Char In sText
+            Send(oControl, &H102, AscW(c))
+        Next
+    End Sub
+
+    ''' <summary>Raises a button's Click as the mouse does, also on a form that a modal dialog covers.</summary>
+    Public Shared Sub Click(ByVal oButton As Button)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oButton, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Raises a control's KeyDown as a key with modifiers (Ctrl+A) would.</summary>
+    Public Shared Sub KeyDown(ByVal oControl As Control, ByVal eKeys As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oControl, {New KeyEventArgs(eKeys)})
+    End Sub
+
+    ''' <summary>
+    ''' The one thread that the forms of every test run on, as the program's forms run on its one
+    ''' thread; each Run hands its body to it.
+    ''' </summary>
+    Private Shared ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
+    Private Shared ReadOnly UIThread As Thread = Start_UIThread()
+
+    Private Shared Function Start_UIThread() As Thread
         Dim oThread As New Thread(Sub()
-                                      Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 150}
-                                      AddHandler oTimer.Tick, AddressOf Tick
-                                      oTimer.Start()
-                                      Try
-                                          oBody()
-                                      Catch ex As Exception
-                                          Failure = ex
-                                      End Try
-                                      oTimer.Stop()
+                                      SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext)
+                                      For Each oWork As Action In Work.GetConsumingEnumerable()
+                                          oWork()
+                                      Next
                                   End Sub)
         oThread.IsBackground = True
         oThread.SetApartmentState(ApartmentState.STA)
         oThread.Start()
+        Return oThread
+    End Function
+
+    ''' <summary>Runs the body and fails when it throws, when a step throws or when it hangs.</summary>
+    Public Sub Run(ByVal oBody As Action, Optional ByVal iSeconds As Integer = 60)
+        Dim oDone As New ManualResetEventSlim
+        Work.Add(Sub()
+                     Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 150}
+                     AddHandler oTimer.Tick, AddressOf Tick
+                     oTimer.Start()
+                     Try
+                         oBody()
+                     Catch ex As Exception
+                         Failure = ex
+                     End Try
+                     oTimer.Dispose()
+                     oDone.Set()
+                 End Sub)
         Dim dEnd As Date = Now.AddSeconds(iSeconds)
-        Do Until oThread.Join(100)
+        Do Until oDone.Wait(100)
             If Failure IsNot Nothing OrElse Now > dEnd Then Exit Do
         Loop
+        If Not oDone.IsSet Then
+            ' The forms left open are closed, so that the next test finds the thread free.
+            Dim sOpen As String = String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & " " & f.Text))
+            For Each oForm As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
+                oForm.BeginInvoke(Sub() oForm.Close())
+            Next
+            oDone.Wait(10000)
+            If Failure Is Nothing Then Failure = New TimeoutException("UI still waiting; steps left: " & Steps.Count & "; open: " & sOpen & "; messages: " & String.Join(" / ", Messages))
+        End If
         If Failure IsNot Nothing Then Throw New Exception("UI failed: " & Failure.ToString, Failure)
-        If oThread.IsAlive Then Throw New TimeoutException("UI still waiting; steps left: " & Steps.Count & "; open: " & _
-            String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & " " & f.Text)) & "; messages: " & String.Join(" / ", Messages))
         If Steps.Count > 0 Then Throw New Exception(Steps.Count & " steps were not reached")
     End Sub
 
