@@ -746,9 +746,9 @@ Public Class Form1
 
         '-- 先頭３行
         sb.AppendLine("LOAD DATA")
-        ' This INFILE name must have the same base name as the .dat file written by Make_File_DAT,
-        ' because the loader resolves it relative to the batch's working folder.
-        sb.AppendLine("INFILE '" & psTable & ".DAT'")
+        ' This INFILE name must be the name of the .dat file written by Make_File_DAT, case
+        ' included, because the loader resolves it relative to the batch's working folder.
+        sb.AppendLine("INFILE '" & psTable & ".dat'")
         sb.AppendLine(tBgw.grpMode)
         sb.Append("INTO TABLE " & psTable)
         If psComments <> "" Then
@@ -1223,9 +1223,9 @@ Public Class Form1
                     End If
                 End If
 
-                '-- 文字列項目の場合、"を削除する
+                '-- 文字列項目の場合、"を削除する (a doubled quote inside stands for one, as Make_SQL_DAT writes it)
                 If lData(iCnt).Length - 2 >= 0 And lColumnDataType(iCnt) = "CHAR" Then
-                    lData(iCnt) = lData(iCnt).Substring(1, lData(iCnt).Length - 2)
+                    lData(iCnt) = Replace(lData(iCnt).Substring(1, lData(iCnt).Length - 2), """""", """")
                 End If
             Next
 

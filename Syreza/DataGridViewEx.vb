@@ -178,10 +178,11 @@ Public Class DataGridViewEx
             ' header leaves 31 px for right-aligned text.
             rct2.Inflate(-5, -2)
 
+            ' Mono leaves the inherited font and colour of a row empty; the grid's own stand in.
             TextRenderer.DrawText(e.Graphics, _
                 (e.RowIndex + 1).ToString, _
-                e.InheritedRowStyle.Font, rct2, _
-                e.InheritedRowStyle.ForeColor, _
+                If(e.InheritedRowStyle.Font, Me.Font), rct2, _
+                If(e.InheritedRowStyle.ForeColor.IsEmpty, Me.ForeColor, e.InheritedRowStyle.ForeColor), _
                 TextFormatFlags.Right Or TextFormatFlags.VerticalCenter)
         End If
     End Sub

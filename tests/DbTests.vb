@@ -186,7 +186,7 @@ Public Class DbTests
         Assert.Equal("シェアウェア「未レジスト」", sNotice)
         Assert.Equal(sFolder & vbLf, Opened(sOpened))
         Dim T As String = vbTab & vbTab & vbTab
-        Assert.Equal(String.Join(vbCrLf, "LOAD DATA", "INFILE 'EMP.DAT'", "REPLACE", "INTO TABLE EMP" & T & "-- 社員", _
+        Assert.Equal(String.Join(vbCrLf, "LOAD DATA", "INFILE 'EMP.dat'", "REPLACE", "INTO TABLE EMP" & T & "-- 社員", _
             "FIELDS TERMINATED BY "","" OPTIONALLY ENCLOSED BY '""'", "TRAILING NULLCOLS", "(", _
             "  ""EMPNO""," & T & "-- 社員番号", "  ""ENAME"" CHAR(10)," & T & "-- 社員名", "  ""JOB"" CHAR(9)," & T & "-- 職種", _
             "  ""MGR""," & T & "-- 上司", "  ""HIREDATE"" DATE ""yyyy/mm/dd""," & T & "-- 入社日", "  ""SAL""," & T & "-- 給与", _
