@@ -1225,7 +1225,7 @@ Public Class Form1
 
                 '-- 文字列項目の場合、"を削除する (a doubled quote inside stands for one, as Make_SQL_DAT writes it)
                 If lData(iCnt).Length - 2 >= 0 And lColumnDataType(iCnt) = "CHAR" Then
-                    lData(iCnt) = Replace(lData(iCnt).Substring(1, lData(iCnt).Length - 2), """""", """")
+                    lData(iCnt) = lData(iCnt).Substring(1, lData(iCnt).Length - 2).Replace("""""", """")
                 End If
             Next
 

@@ -59,6 +59,8 @@ Friend Module Fixture
                       Return ui.Press(f, o.btnConnect)
                   End Function)
         ui.AnswerMessage("No")
+        ' The next steps wait till the logon dialog has returned and the tables are listed.
+        ui.Answer(Function(f) TypeOf f Is Form1 AndAlso CType(f, Form1).OracleConnect.IsConnect)
     End Sub
 
     ''' <summary>

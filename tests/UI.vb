@@ -63,8 +63,9 @@ Friend Class UI
 
     Private Sub Tick()
         Try
-            Dim oForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso Not Busy.Contains(f))
-            If oForm Is Nothing Then Exit Sub
+            ' Only the newest form is answered, and not while an answer to it is still running.
+            Dim oForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+            If oForm Is Nothing OrElse Busy.Contains(oForm) Then Exit Sub
             If Steps.Count > 0 AndAlso Steps.Peek()(oForm) Then
                 Steps.Dequeue()
             Else
