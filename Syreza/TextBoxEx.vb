@@ -205,7 +205,8 @@ Public Class TextBoxEx
         sPattern = Replace(sPattern, "%@%", "[ -/:-@[-`{-~]") 'スペースを含む
         ' Must stay before the %＠% line, since its output contains %＠%.
         sPattern = Replace(sPattern, "%＠＠%", "%＠%|[①②③④⑤⑥⑦⑧⑨⑩⑪⑫⑬⑭⑮⑯⑰⑱⑲⑳ⅠⅡⅢⅣⅤⅥⅦⅧⅨⅩ㍉㌔㌢㍍㌘㌧㌃㌶㍑㍗㌍㌦㌣㌫㍊㌻㎜㎝㎞㎎㎏㏄㎡㍻〝〟№㏍℡㊤㊥㊦㊧㊨㈱㈲㈹㍾㍽㍼≒≡∫∮∑√⊥∠∟⊿∵∩∪]")
-        sPattern = Replace(sPattern, "%＠%", "[、。，．：；？！゛゜´｀¨＾￣＿ヽヾゝゞ〃仝々〆〇ー―‐／＼～∥｜…‥‘’" & Chr(-32408).ToString & "（）〔〕［］｛｝〈〉《》「」『』【】＋－±×÷＝≠＜＞≦≧∞∴♂♀°′″℃￥＄￠￡％＃＆＊＠§☆★○●◎◇◆□■△▲▽▼※〒→←↑↓〓∈∋⊆⊇⊂⊃∪∩∧∨￢⇒⇔∀∃∠⊥⌒∂∇≡≒≪≫√∽∝∵∫∬Å‰♯♭♪†‡¶◯]")
+        ' ChrW(&H201D) is the ” that Chr(-32408) gives in code page 932; Mono has no such code page.
+        sPattern = Replace(sPattern, "%＠%", "[、。，．：；？！゛゜´｀¨＾￣＿ヽヾゝゞ〃仝々〆〇ー―‐／＼～∥｜…‥‘’" & ChrW(&H201D).ToString & "（）〔〕［］｛｝〈〉《》「」『』【】＋－±×÷＝≠＜＞≦≧∞∴♂♀°′″℃￥＄￠￡％＃＆＊＠§☆★○●◎◇◆□■△▲▽▼※〒→←↑↓〓∈∋⊆⊇⊂⊃∪∩∧∨￢⇒⇔∀∃∠⊥⌒∂∇≡≒≪≫√∽∝∵∫∬Å‰♯♭♪†‡¶◯]")
         ' JIS X 0201仮名=半角カタカナ　
         sPattern = Replace(sPattern, "%KK%", "%K%|[ ､｡ｰ]")
         sPattern = Replace(sPattern, "%K%", "[ｦ-ｯｱ-ﾟ]")

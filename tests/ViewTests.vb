@@ -105,4 +105,86 @@ Public Class ViewTests
         Assert.Equal(IO.Path.Combine(sOut, "INSERT_ITEMS_商品.sql") & vbLf, Opened(sOpened).Split({vbLf}, 2, StringSplitOptions.None)(0) & vbLf)
     End Sub
 
+    <Fact>
+    Public Sub ExcelExportSavesTheHeaderRowsAndTheRowsAndGivesTheClipboardBack()
+        Dim sOut As String = NewFolder("excel")
+        Dim ui As New UI
+        OpenView(ui, WriteControlFile())
+        Dim oSetting As New clsFormViewSetting With {.txtOutputDir = sOut, .txtExcelFileName = "%T%.xls", .chkExcelColumnName = True, .chkExcelColumnCommnet = True}
+        Dim sClipboard As String = ""
+        ui.Answer(Function(f)
+                      If Not TypeOf f Is FormView Then Return False
+                      Return ui.Later(f, Sub()
+                                             Clipboard.SetText("mine")
+                                             CType(f, FormView).mnuExcel.PerformClick()
+                                             sClipboard = Clipboard.GetText
+                                             f.Close()
+                                         End Sub)
+                  End Function)
+        OnMain(ui, Sub(f) f.Close())
+        IO.File.Delete(IniPath)
+        Set_OptionSetting(oSetting, IniPath)
+        ui.Run(Sub() Application.Run(Global.SqlLoaderPlus.My.MyProject.Forms.Form1))
+        Assert.Equal(String.Join(vbCrLf, "ID" & vbTab & "NAME" & vbTab & "SOLD" & vbTab & "PRICE", "番号" & vbTab & "名前" & vbTab & "売上日" & vbTab & "価格", _
+                                 "1" & vbTab & "pen, blue" & vbTab & "2024/01/31" & vbTab & "120", "2" & vbTab & "say ""hi""" & vbTab & "SYSDATE" & vbTab, _
+                                 "3" & vbTab & vbTab & vbTab & "80", ""), IO.File.ReadAllText(IO.Path.Combine(sOut, "ITEMS.xls")))
+        Assert.Equal("mine", sClipboard)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsDialogChangesTheSettingsAndTheNextViewKeepsThem()
+        Dim sOut As String = NewFolder("options")
+        Dim sCtl As String = WriteControlFile()
+        Dim ui As New UI
+        OpenView(ui, sCtl)
+        Dim sShown As String = ""
+        ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub() CType(f, FormView).mnuSetting.PerformClick()))
+        ui.Answer(Function(f)
+                      If Not TypeOf f Is FormViewOption Then Return False
+                      Dim o As FormViewOption = CType(f, FormViewOption)
+                      sShown = String.Join("|", o.txtInsertFileName.Text, o.txtExcelFileName.Text, o.chkInsertColumnName.Checked, o.chkExcelColumnCommnet.Checked)
+                      o.txtOutputDir.Text = sOut
+                      o.txtInsertFileName.Text = "%C%-%T%.sql"
+                      o.chkInsertColumnName.Checked = False
+                      o.chkExcelColumnCommnet.Checked = False
+                      Return ui.Press(f, o.btnOK)
+                  End Function)
+        ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub() f.Close()))
+        OnMain(ui, Sub(f) f.mnuCTLReader.PerformClick())
+        ui.Answer(Function(f)
+                      If f.Text <> "ファイルを開く" Then Return False
+                      Descendants(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sCtl
+                      Return ui.Press(f, Descendants(f).OfType(Of Button).First(Function(b) b.Text = "Open"))
+                  End Function)
+        ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub()
+                                                                          CType(f, FormView).mnuInsert.PerformClick()
+                                                                          f.Close()
+                                                                      End Sub))
+        OnMain(ui, Sub(f) f.Close())
+        RunMain(ui)
+        Assert.Equal("INSERT_%T%_%C%.sql|%T%_%C%.xls|True|True", sShown)
+        Dim sIni As String = IO.File.ReadAllText(IniPath)
+        Assert.Contains("txtInsertFileName=%C%-%T%.sql", sIni)
+        Assert.Contains("chkExcelColumnCommnet=False", sIni)
+        Assert.Contains(Environment.NewLine & "INSERT INTO ITEMS VALUES (3,NULL,NULL,80);", IO.File.ReadAllText(IO.Path.Combine(sOut, "商品-ITEMS.sql")))
+    End Sub
+
+    <Fact>
+    Public Sub ExportsOfAViewWithoutRowsGiveTheirErrorMessage()
+        ' A control file that names no column and no data file: the grid has no rows at all.
+        RecordOpens()
+        Dim sCtl As String = IO.Path.Combine(NewFolder("empty"), "NONE.ctl")
+        IO.File.WriteAllText(sCtl, String.Join(vbCrLf, "LOAD DATA", "INSERT", "INTO TABLE NONE", "(", ")", ""))
+        Dim ui As New UI
+        OpenView(ui, sCtl)
+        ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub() CType(f, FormView).mnuInsert.PerformClick()))
+        ui.AnswerMessage("OK")
+        ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub() CType(f, FormView).mnuExcel.PerformClick()))
+        ui.AnswerMessage("OK")
+        ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub() f.Close()))
+        OnMain(ui, Sub(f) f.Close())
+        RunMain(ui)
+        Assert.Equal({"データがありません。", "データがありません。"}, ui.Messages)
+    End Sub
+
 End Class

@@ -1,0 +1,96 @@
+Imports Syreza
+
+''' <summary>The Syreza controls and helpers that the jobs rest on.</summary>
+Public Class LibraryTests
+
+    <Fact>
+    Public Sub GridPastesTheClipboardFromTheCurrentCellAndDeleteEmptiesTheSelection()
+        Dim sPasted As String = "", sDeleted As String = ""
+        Dim ui As New UI
+        ui.Run(Sub()
+                   Dim oForm As New Form
+                   Dim oGrid As New DataGridViewEx With {.AllowUserToAddRows = False}
+                   oForm.Controls.Add(oGrid)
+                   oForm.Show()
+                   oGrid.Init(3, 3)
+                   oGrid.CurrentCell = oGrid.Item(1, 1)
+                   Clipboard.SetText("a" & vbTab & "b" & vbTab & "c" & vbCrLf & "d" & vbCrLf & "e" & vbCrLf)
+                   UI.KeyDown(oGrid, Keys.Control Or Keys.V)
+                   Dim Cells = Function() String.Join(",", Enumerable.Range(0, 3).Select(Function(y) String.Join("|", Enumerable.Range(0, 3).Select(Function(x) IsNothingEx(oGrid.Item(x, y).Value, "-")))))
+                   sPasted = Cells()
+                   oGrid.ClearSelection()
+                   oGrid.Item(1, 1).Selected = True
+                   oGrid.Item(2, 1).Selected = True
+                   UI.KeyDown(oGrid, Keys.Delete)
+                   sDeleted = Cells()
+                   oForm.Close()
+               End Sub)
+        Assert.Equal("-|-|-,-|a|b,-|d|-", sPasted)
+        Assert.Equal("-|-|-,-||,-|d|-", sDeleted)
+    End Sub
+
+    <Fact>
+    Public Sub BrowseBoxMarksAPathThatDoesNotExist()
+        Dim sFolder As String = NewFolder("browse")
+        Dim lErrors As New List(Of Boolean)
+        Dim ui As New UI
+        ui.Run(Sub()
+                   Dim oBox As New TextBoxBrowser With {.DropType = TextBoxBrowser.tDrop.Folder, .ErrorColor = Color.Red}
+                   For Each sPath In {IO.Path.Combine(sFolder, "missing"), sFolder, ""}
+                       oBox.Text = sPath
+                       lErrors.Add(oBox.IsPathError)
+                   Next
+                   oBox.DropType = TextBoxBrowser.tDrop.File
+                   oBox.Text = sFolder
+                   lErrors.Add(oBox.IsPathError)
+               End Sub)
+        Assert.Equal({True, False, False, True}, lErrors)
+    End Sub
+
+    <Fact>
+    Public Sub TextBoxKeepsOnlyTheCharactersThatItsPatternTakes()
+        Dim sText As String = ""
+        Dim ui As New UI
+        ui.Run(Sub()
+                   Dim oForm As New Form
+                   Dim oBox As New TextBoxEx With {.FormatPattern = "%9%", .FormatCase = TextBoxEx.FormatCases.Upper}
+                   oForm.Controls.Add(oBox)
+                   oForm.Show()
+                   UI.Type(oBox, "a1b2")
+                   sText = oBox.Text
+                   oForm.Close()
+               End Sub)
+        Assert.Equal("12", sText)
+    End Sub
+
+    <Fact>
+    Public Sub IniKeysAreFoundWhateverTheirCaseAndNothingRemovesAKeyOrASection()
+        Dim sIni As String = IO.Path.Combine(NewFolder("ini"), "test.ini")
+        Set_ini_String("A", "Name", "one", sIni)
+        Set_ini_Integer("A", "Count", 3, sIni)
+        Set_ini_String("B", "Path", "C:\x=y", sIni)
+        Assert.Equal("one", Get_ini_String("a", "NAME", "", sIni))
+        Assert.Equal(3, Get_ini_Integer("A", "Count", -1, sIni))
+        Assert.Equal("C:\x=y", Get_ini_FilePath("B", "Path", "default", sIni))
+        Set_ini_String("A", "Name", Nothing, sIni)
+        Assert.Equal("gone", Get_ini_String("A", "Name", "gone", sIni))
+        Set_ini_String("A", Nothing, Nothing, sIni)
+        Assert.Equal(-1, Get_ini_Integer("A", "Count", -1, sIni))
+        Assert.Equal("default", Get_ini_FilePath("A", "Path", "default", sIni))
+        Assert.Equal("[B]" & vbCrLf & "Path=C:\x=y" & vbCrLf, IO.File.ReadAllText(sIni))
+    End Sub
+
+    <Fact>
+    Public Sub HelpersFindQuotePairsProgramsOnPathAndNumbers()
+        Dim iStart, iEnd As Integer
+        Assert.True(Get_PairChar(2, "1,""a,b"",3", """", """", iStart, iEnd))
+        Assert.Equal({2, 6}, {iStart, iEnd})
+        Assert.False(Get_PairChar(7, "1,""a,b"",3", """", """", iStart, iEnd))
+        Assert.Equal("/bin/sh", Get_ENV_PATH("sh").Replace("/usr/bin/sh", "/bin/sh"))
+        Assert.Equal("", Get_ENV_PATH("no-such-program.exe"))
+        Assert.True(IsNumber("6"))
+        Assert.False(IsNumber("6 WITH TIME ZONE"))
+        Assert.Equal("x", IsNothingEx(DBNull.Value, "x"))
+    End Sub
+
+End Class
