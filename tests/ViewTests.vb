@@ -19,10 +19,14 @@ Public Class ViewTests
     Private Shared Sub OpenView(ByVal ui As UI, ByVal sCtl As String)
         StartMain(ui)
         OnMain(ui, Sub(f) f.mnuCTLReader.PerformClick())
+        AnswerOpen(ui, sCtl)
+    End Sub
+
+    ''' <summary>Picks the file in the open dialog, as a user types its path and presses Open.</summary>
+    Private Shared Sub AnswerOpen(ByVal ui As UI, ByVal sPath As String)
         ui.Answer(Function(f)
                       If f.Text <> "ファイルを開く" Then Return False
-                      Dim oName As ComboBox = Descendants(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                      oName.Text = sCtl
+                      Descendants(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sPath
                       Return ui.Press(f, Descendants(f).OfType(Of Button).First(Function(b) b.Text = "Open"))
                   End Function)
     End Sub
@@ -37,14 +41,6 @@ Public Class ViewTests
             lRows.Add(String.Join("|", Enumerable.Range(0, v.dgvData.ColumnCount).Select(Function(x) IsNothingEx(v.dgvData.Item(x, y).Value, "-"))))
         Next
         Return String.Join(vbLf, lRows)
-    End Function
-
-    ''' <summary>Sets the view's options in the program's ini, as the options dialog leaves them.</summary>
-    Private Shared Function SetOptions(ByVal sFolder As String, ByVal bColumnName As Boolean) As clsFormViewSetting
-        Dim oSetting As New clsFormViewSetting With {.txtOutputDir = sFolder, .chkInsertColumnName = bColumnName}
-        IO.File.Delete(IniPath)
-        Set_OptionSetting(oSetting, IniPath)
-        Return oSetting
     End Function
 
     <Fact>
@@ -69,10 +65,11 @@ Public Class ViewTests
     Public Sub InsertExportWritesStatementsWithOrWithoutTheColumnList()
         Dim sOpened As String = RecordOpens()
         Dim sOut As String = NewFolder("insert")
+        Dim sCtl As String = WriteControlFile()
         Dim ui As New UI
-        OpenView(ui, WriteControlFile())
-        SetOptions(sOut, True)
-        Dim sWithout As String = ""
+        OpenView(ui, sCtl)
+        IO.File.Delete(IniPath)
+        Set_OptionSetting(New clsFormViewSetting With {.txtOutputDir = sOut}, IniPath)
         ui.Answer(Function(f)
                       If Not TypeOf f Is FormView Then Return False
                       Return ui.Later(f, Sub()
@@ -83,11 +80,7 @@ Public Class ViewTests
                                          End Sub)
                   End Function)
         OnMain(ui, Sub(f) f.mnuCTLReader.PerformClick())
-        ui.Answer(Function(f)
-                      If f.Text <> "ファイルを開く" Then Return False
-                      Descendants(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = IO.Path.Combine(NewFolder("ctl2"), "..", "ctl", "ITEMS.ctl")
-                      Return ui.Press(f, Descendants(f).OfType(Of Button).First(Function(b) b.Text = "Open"))
-                  End Function)
+        AnswerOpen(ui, sCtl)
         ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub()
                                                                           CType(f, FormView).mnuInsert.PerformClick()
                                                                           f.Close()
@@ -151,11 +144,7 @@ Public Class ViewTests
                   End Function)
         ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub() f.Close()))
         OnMain(ui, Sub(f) f.mnuCTLReader.PerformClick())
-        ui.Answer(Function(f)
-                      If f.Text <> "ファイルを開く" Then Return False
-                      Descendants(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sCtl
-                      Return ui.Press(f, Descendants(f).OfType(Of Button).First(Function(b) b.Text = "Open"))
-                  End Function)
+        AnswerOpen(ui, sCtl)
         ui.Answer(Function(f) TypeOf f Is FormView AndAlso ui.Later(f, Sub()
                                                                           CType(f, FormView).mnuInsert.PerformClick()
                                                                           f.Close()
