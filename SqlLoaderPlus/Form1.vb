@@ -532,10 +532,14 @@ Public Class Form1
                     ' BY '"' clause in the control file, so a comma inside a value is not read as
                     ' a field end.
                     sb.Append("'""' || REPLACE(""" & typTable(i).COLUMN_NAME & """,'""','""""') || '""'")
-                Case "DATE", "TIMESTAMP"
-                    sb.Append("TO_CHAR(" & typTable(i).COLUMN_NAME & ",'" & typTable(i).FORMAT & "')")
                 Case Else
-                    sb.Append(typTable(i).COLUMN_NAME)
+                    ' A column that Get_Table gave a mask (DATE, and TIMESTAMP(n) by its first 9
+                    ' characters) goes through TO_CHAR with it; the others are written as they are.
+                    If typTable(i).FORMAT <> "" Then
+                        sb.Append("TO_CHAR(" & typTable(i).COLUMN_NAME & ",'" & typTable(i).FORMAT & "')")
+                    Else
+                        sb.Append(typTable(i).COLUMN_NAME)
+                    End If
             End Select
 
             sb.Append(" || ',' || " & vbCrLf)

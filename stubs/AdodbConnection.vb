@@ -43,7 +43,7 @@ Namespace ADODB
         ' Reads every row into memory (client-side cursor).
         Public Function Execute(ByVal sSql As String) As Recordset
             Dim oRs As New Recordset
-            Using oCmd As New MySqlCommand(OuterJoinToAnsi(sSql), oConn)
+            Using oCmd As New MySqlCommand(OuterJoinToAnsi(FractionToMariaDB(sSql)), oConn)
                 Using oReader As MySqlDataReader = oCmd.ExecuteReader()
                     For i As Integer = 0 To oReader.FieldCount - 1
                         oRs.Names.Add(oReader.GetName(i))
@@ -77,6 +77,27 @@ Namespace ADODB
                 m = oCond.Match(sSql)
             End While
             Return sSql
+        End Function
+
+        ' MariaDB's TO_CHAR has no FF element (the fraction of a second, FF1 to FF9 digits; FF six):
+        ' "TO_CHAR(C,'hh24:mi:ss.ff3')" becomes "(TO_CHAR(C,'hh24:mi:ss.') || RPAD(DATE_FORMAT(C,'%f'),3,'0'))".
+        Private Shared Function FractionToMariaDB(ByVal sSql As String) As String
+            Return Regex.Replace(sSql, "TO_CHAR\(([^,()]+),'([^']*)'\)",
+                Function(m As Match)
+                    Dim sCol As String = m.Groups(1).Value
+                    Dim aPart() As String = Regex.Split(m.Groups(2).Value, "(FF[1-9]?)", RegexOptions.IgnoreCase)
+                    If aPart.Length = 1 Then Return m.Value
+                    Dim lOut As New List(Of String)
+                    For i As Integer = 0 To aPart.Length - 1
+                        If i Mod 2 = 1 Then
+                            Dim sDigits As String = If(aPart(i).Length = 3, aPart(i).Substring(2), "6")
+                            lOut.Add("RPAD(DATE_FORMAT(" & sCol & ",'%f')," & sDigits & ",'0')")
+                        ElseIf aPart(i) <> "" Then
+                            lOut.Add("TO_CHAR(" & sCol & ",'" & aPart(i) & "')")
+                        End If
+                    Next
+                    Return "(" & String.Join(" || ", lOut) & ")"
+                End Function, RegexOptions.IgnoreCase)
         End Function
 
     End Class
