@@ -393,6 +393,7 @@ Public Class Form1
     Private Sub OracleConnect_DisConnect(ByVal sender As Object, ByVal e As System.EventArgs) Handles OracleConnect.DisConnect
         txtTarget.Text = ""
         lvwTable.Items.Clear()
+        lblCount.Text = lvwTable.SelectedItems.Count.ToString & "個"
         grpTable.Enabled = False
         grpOption.Enabled = False
         pnlMake.Enabled = False
