@@ -41,7 +41,7 @@ Module mdlOracle
 
             Return True
         Catch oExcept As Exception
-            Call MessageBox.Show(oExcept.Message, C_ORA_ERROR, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Call Show_Message(oExcept.Message, C_ORA_ERROR, MessageBoxIcon.Error)
 
             Return False
         End Try

@@ -217,7 +217,19 @@ Module mdlSyreza
 
         My.Computer.FileSystem.WriteAllText(sPath, sWork.ToString, True, System.Text.Encoding.Default)
 
-        MessageBox.Show(ex.Message, "例外エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Show_Message(ex.Message, "例外エラー", MessageBoxIcon.Error)
+    End Sub
+
+    '==================================================================
+    '　メッセージを表示する(BackgroundWorkerから呼ばれた時は、フォームのスレッドで表示する)
+    '==================================================================
+    Public Sub Show_Message(ByVal sText As String, ByVal sCaption As String, ByVal nIcon As MessageBoxIcon)
+        Dim oForm As Form = If(Application.OpenForms.Count > 0, Application.OpenForms(0), Nothing)
+        If oForm IsNot Nothing AndAlso oForm.InvokeRequired Then
+            oForm.Invoke(Sub() MessageBox.Show(sText, sCaption, MessageBoxButtons.OK, nIcon))
+        Else
+            MessageBox.Show(sText, sCaption, MessageBoxButtons.OK, nIcon)
+        End If
     End Sub
 
     '==============================================
