@@ -73,18 +73,22 @@ Public Module mdlControl
 
     ''' <summary>
     ''' The text boxes, check boxes, radio buttons and TextBoxBrowsers inside the container, at any
-    ''' depth; a TextBoxBrowser counts as one input.
+    ''' depth; a TextBoxBrowser counts as one input. Those directly in the container come before
+    ''' those in its panels and groups, so that an outer input's TextChanged handler (Form1's save
+    ''' folder fills the Log folder) runs before the nested inputs get their own values.
     ''' </summary>
     Private Function Get_Inputs(ByVal oContainer As Control) As List(Of Control)
         Dim lInputs As New List(Of Control)
+        Dim lNested As New List(Of Control)
         For Each oControl As Control In oContainer.Controls
             If TypeOf oControl Is TextBoxBase OrElse TypeOf oControl Is CheckBox OrElse _
                TypeOf oControl Is RadioButton OrElse TypeOf oControl Is TextBoxBrowser Then
                 lInputs.Add(oControl)
             ElseIf Not TypeOf oControl Is UserControl Then
-                lInputs.AddRange(Get_Inputs(oControl))
+                lNested.AddRange(Get_Inputs(oControl))
             End If
         Next
+        lInputs.AddRange(lNested)
         Return lInputs
     End Function
 
