@@ -87,13 +87,15 @@ Public Class DbTests
         OnMain(ui, Sub(f)
                        sListed = String.Join("|", f.lvwTable.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "=" & i.SubItems(1).Text)) & _
                                  ";" & f.txtTarget.Text & ";" & f.grpTable.Enabled & f.grpOption.Enabled & f.pnlMake.Enabled
+                       f.lvwTable.Items(0).Selected = True
+                       f.lvwTable.Items(2).Selected = True
                        f.OracleConnect.btnConnect.PerformClick()
-                       sCleared = f.lvwTable.Items.Count & ";" & f.txtTarget.Text & ";" & f.grpTable.Enabled & f.grpOption.Enabled & f.pnlMake.Enabled
+                       sCleared = f.lvwTable.Items.Count & ";" & f.txtTarget.Text & ";" & f.grpTable.Enabled & f.grpOption.Enabled & f.pnlMake.Enabled & ";" & f.lblCount.Text
                        f.Close()
                    End Sub)
         RunMain(ui)
         Assert.Equal("DEPT= |DOCS=文書|EMP=社員;SCOTT/TIGER@XE;TrueTrueTrue", sListed)
-        Assert.Equal("0;;FalseFalseFalse", sCleared)
+        Assert.Equal("0;;FalseFalseFalse;0個", sCleared)
     End Sub
 
     <Fact>
@@ -135,8 +137,9 @@ Public Class DbTests
     End Function
 
     <Fact>
-    Public Sub MakeChecksTheSelectionTheOutputsAndTheSaveFolderFirst()
+    Public Sub MakeChecksTheSelectionTheOutputsAndTheSaveFolderFirstAndShowsADatabaseError()
         Dim sFolder As String = IO.Path.Combine(NewFolder("checks"), "missing")
+        Dim sRefused As String = NewFolder("refused")
         Dim ui As UI = StartLoggedOn()
         OnMain(ui, Sub(f)
                        f.btnMake.PerformClick()
@@ -148,16 +151,26 @@ Public Class DbTests
                        f.chkCtl.Checked = True
                        f.txtDat.Text = sFolder
                        f.btnMake.PerformClick()
+                       ' A DATE mask that the database refuses: the worker's error is answered, and the make ends.
+                       f.txtDat.Text = sRefused
+                       f.txtFormat_Date.Text = "yyyy-mm-dd hh24:mi:ss.ff(n)"
+                       f.chkDat.Checked = True
+                       f.lvwTable.Items(1).Selected = False
+                       f.chkOpenFolder.Checked = False
+                       f.btnMake.PerformClick()
                        f.Close()
                    End Sub)
         ui.AnswerMessage("OK")
         ui.AnswerMessage("OK")
         ui.AnswerMessage("No")
         ui.AnswerMessage("OK")
+        ui.AnswerMessage("OK")
         RunMain(ui)
         Assert.Equal({"入力されたログイン情報はリストに存在していません。追加してしますか？", "対象が選択されていません", "制御ファイル・データファイル・実行バッチファイル" & vbNewLine & "いずれかにチェックを入れてください。", _
-                      "Datファイルの出力先が存在しません。" & vbNewLine & "フォルダを作成しますか？", "Datファイルの出力先を設定しなおしてください。"}, ui.Messages)
+                      "Datファイルの出力先が存在しません。" & vbNewLine & "フォルダを作成しますか？", "Datファイルの出力先を設定しなおしてください。"}, ui.Messages.Take(5))
         Assert.False(IO.Directory.Exists(sFolder))
+        Assert.StartsWith("Invalid argument error: date format not recognized", ui.Messages(5))
+        Assert.Equal({"DEPT.ctl", "DEPT.dat", "EMP.ctl"}, IO.Directory.GetFiles(sRefused).Select(Function(s) IO.Path.GetFileName(s)).OrderBy(Function(s) s))
     End Sub
 
     <Fact>
@@ -192,10 +205,10 @@ Public Class DbTests
             "  ""MGR""," & T & "-- 上司", "  ""HIREDATE"" DATE ""yyyy/mm/dd""," & T & "-- 入社日", "  ""SAL""," & T & "-- 給与", _
             "  ""COMM""," & T & "-- 歩合", "  ""DEPTNO"",", "  ""UPDATED_AT"" TIMESTAMP ""yyyy/mm/dd hh24:mi:ss.ff6""" & T & "-- 更新日時", ")", ""), _
             IO.File.ReadAllText(IO.Path.Combine(sFolder, "EMP.ctl")))
-        Assert.Equal({"7369,""SMITH"",""CLERK"",7902,1980/12/17,800.00,,20,2024-01-02 03:04:05.123456", _
-                      "7499,""ab""""c"",""SALESMAN"",7698,1981/02/20,1600.50,300,30,2024-12-31 23:59:59.000001", _
+        Assert.Equal({"7369,""SMITH"",""CLERK"",7902,1980/12/17,800.00,,20,2024/01/02 03:04:05.123456", _
+                      "7499,""ab""""c"",""SALESMAN"",7698,1981/02/20,1600.50,300,30,2024/12/31 23:59:59.000001", _
                       "7521,""x,y"","""",,,1250.00,0.25,,", _
-                      "7839,""山田"",""PRESIDENT"",,1981/11/17,5000.00,,10,2025-06-30 12:00:00.000000", ""}, _
+                      "7839,""山田"",""PRESIDENT"",,1981/11/17,5000.00,,10,2025/06/30 12:00:00.000000", ""}, _
                      Split(IO.File.ReadAllText(IO.Path.Combine(sFolder, "EMP.dat")), vbCrLf))
         Dim sBat As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "_SqlLoaderPlus.bat"))
         Assert.Contains(vbCrLf & "SET ORA_SQLLDR=C:\ora\bin\sqlldr.exe" & vbCrLf & "SET LOG_DIR=" & sFolder & "\" & vbCrLf, sBat)
@@ -203,8 +216,9 @@ Public Class DbTests
         Assert.Contains(vbCrLf & "%ORA_SQLLDR% %TARGET% control=EMP.ctl log=%LOG_DIR%EMP.log bad=%BAD_DIR%EMP.bad discard=%DSC_DIR%EMP.dsc" & vbCrLf, sBat)
         Assert.EndsWith(vbCrLf & "PAUSE" & vbCrLf & ":EXIT" & vbCrLf & vbCrLf, sBat)
         Assert.Contains(vbCrLf & "SET ORA_SQLPLS=C:\ora\bin\sqlplus.exe" & vbCrLf & "SET TARGET=SCOTT/TIGER@XE" & vbCrLf, IO.File.ReadAllText(IO.Path.Combine(sFolder, "_DatMaker.bat")))
-        Assert.Contains(vbCrLf & "spool EMP.dat" & vbCrLf & "Select EMPNO || ',' || " & vbCrLf & "'""' || REPLACE(""ENAME"",'""','""""') || '""' || ',' || " & vbCrLf, _
-                        IO.File.ReadAllText(IO.Path.Combine(sFolder, "DatMaker.sql")))
+        Dim sMaker As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "DatMaker.sql"))
+        Assert.Contains(vbCrLf & "spool EMP.dat" & vbCrLf & "Select EMPNO || ',' || " & vbCrLf & "'""' || REPLACE(""ENAME"",'""','""""') || '""' || ',' || " & vbCrLf, sMaker)
+        Assert.Contains(vbCrLf & "TO_CHAR(UPDATED_AT,'yyyy/mm/dd hh24:mi:ss.ff6') as sSQL" & vbCrLf, sMaker)
     End Sub
 
     <Fact>

@@ -72,11 +72,12 @@ Public Class StartTests
 
     <Fact>
     Public Sub OptionsAndColumnWidthsAreKeptForTheNextStart()
-        Dim sFolder As String = NewFolder("kept")
+        Dim sFolder As String = NewFolder("kept"), sLog As String = NewFolder("kept-log")
         Dim ui As New UI
         StartMain(ui)
         OnMain(ui, Sub(f)
                        f.txtDat.Text = sFolder
+                       f.txtLog.Text = sLog
                        f.txtFormat_Date.Text = "dd.mm.yyyy"
                        f.rdbTruncate.Checked = True
                        f.chkDatMaker.Checked = True
@@ -89,12 +90,12 @@ Public Class StartTests
         StartMain(ui2, False, True)
         Dim sRead As String = ""
         OnMain(ui2, Sub(f)
-                        sRead = String.Join("|", f.txtDat.Text, f.txtLog.Text, f.txtFormat_Date.Text, f.txtFormat_Time.Text, f.rdbTruncate.Checked, f.rdbInsert.Checked, _
+                        sRead = String.Join("|", f.txtDat.Text, f.txtLog.Text, f.txtBad.Text, f.txtFormat_Date.Text, f.txtFormat_Time.Text, f.rdbTruncate.Checked, f.rdbInsert.Checked, _
                                             f.chkDatMaker.Checked, f.chkCtl.Checked, f.pnlCtl.Enabled, f.lvwTable.Columns(0).Width, f.lvwTable.Columns(1).Width)
                         f.Close()
                     End Sub)
         RunMain(ui2)
-        Assert.Equal(String.Join("|", sFolder, sFolder, "dd.mm.yyyy", "yyyy/mm/dd hh24:mi:ss.ff(n)", True, False, True, False, False, 150, 121), sRead)
+        Assert.Equal(String.Join("|", sFolder, sLog, sFolder, "dd.mm.yyyy", "yyyy/mm/dd hh24:mi:ss.ff(n)", True, False, True, False, False, 150, 121), sRead)
     End Sub
 
     <Fact>
