@@ -151,6 +151,25 @@ Public Class DataGridViewEx
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Mono's grid begins editing on any letter key, Ctrl+V too, and hands the key to the cell's text
+    ''' box before KeyDown. Ctrl+V is raised to KeyDown here instead, once, and its key up is kept from
+    ''' the grid, so that it pastes through DataGridViewEx_KeyDown as on Windows.
+    ''' </summary>
+    Private _PasteKeyDown As Boolean = False
+    Protected Overrides Function ProcessKeyEventArgs(ByRef m As Message) As Boolean
+        Const WM_KEYDOWN As Integer = &H100, WM_KEYUP As Integer = &H101
+        If m.Msg = WM_KEYDOWN AndAlso CType(m.WParam.ToInt32, Keys) = Keys.V AndAlso ModifierKeys = Keys.Control AndAlso Not IsCurrentCellInEditMode Then
+            _PasteKeyDown = True
+            OnKeyDown(New KeyEventArgs(Keys.Control Or Keys.V))
+            Return True
+        ElseIf m.Msg = WM_KEYUP AndAlso CType(m.WParam.ToInt32, Keys) = Keys.V AndAlso _PasteKeyDown Then
+            _PasteKeyDown = False
+            Return True
+        End If
+        Return MyBase.ProcessKeyEventArgs(m)
+    End Function
+
     Private Sub DataGridViewEx_ColumnAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewColumnEventArgs) Handles Me.ColumnAdded
         If _AutoNumberingColumn Then
             With Me
