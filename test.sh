@@ -5,7 +5,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 need=""
-for p in mono-complete xvfb xauth mariadb-server xdg-utils fonts-ipafont-gothic; do
+for p in mono-complete xvfb xauth mariadb-server xdg-utils fonts-ipafont-gothic libxtst6; do
     dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
 done
 if [ -n "$need" ]; then

@@ -15,9 +15,10 @@ Public Class LibraryTests
                    oGrid.Init(3, 3)
                    oGrid.CurrentCell = oGrid.Item(1, 1)
                    Clipboard.SetText("a" & vbTab & "b" & vbTab & "c" & vbCrLf & "d" & vbCrLf & "e" & vbCrLf)
-                   UI.KeyDown(oGrid, Keys.Control Or Keys.V)
+                   ' Control_L and v, pressed on the keyboard.
+                   UI.PressKeys(oGrid, &HFFE3, &H76)
                    Dim Cells = Function() String.Join(",", Enumerable.Range(0, 3).Select(Function(y) String.Join("|", Enumerable.Range(0, 3).Select(Function(x) IsNothingEx(oGrid.Item(x, y).Value, "-")))))
-                   sPasted = Cells()
+                   sPasted = Cells() & " " & oGrid.IsCurrentCellInEditMode
                    oGrid.ClearSelection()
                    oGrid.Item(1, 1).Selected = True
                    oGrid.Item(2, 1).Selected = True
@@ -25,7 +26,7 @@ Public Class LibraryTests
                    sDeleted = Cells()
                    oForm.Close()
                End Sub)
-        Assert.Equal("-|-|-,-|a|b,-|d|-", sPasted)
+        Assert.Equal("-|-|-,-|a|b,-|d|- False", sPasted)
         Assert.Equal("-|-|-,-||,-|d|-", sDeleted)
     End Sub
 

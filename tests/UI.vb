@@ -95,6 +95,35 @@ Friend Class UI
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oButton, {EventArgs.Empty})
     End Sub
 
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal pName As IntPtr) As IntPtr
+    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal pDisplay As IntPtr, ByVal pKeysym As IntPtr) As Byte
+    Private Declare Function XSetInputFocus Lib "libX11.so.6" (ByVal pDisplay As IntPtr, ByVal pWindow As IntPtr, ByVal iRevertTo As Integer, ByVal pTime As IntPtr) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal pDisplay As IntPtr) As Integer
+    Private Declare Function XTestFakeKeyEvent Lib "libXtst.so.6" (ByVal pDisplay As IntPtr, ByVal iKeycode As Integer, ByVal iPress As Integer, ByVal pDelay As IntPtr) As Integer
+
+    ''' <summary>
+    ''' Presses the keys (X keysyms: held in order, let go in reverse) on the X server's keyboard into
+    ''' the control's window, as a user does, and lets the program take them in for a second.
+    ''' </summary>
+    Public Shared Sub PressKeys(ByVal oControl As Control, ByVal ParamArray aKeysyms() As Integer)
+        oControl.Focus()
+        Application.DoEvents()
+        Dim pDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(pDisplay, oControl.FindForm.Handle, 1, IntPtr.Zero)
+        For Each iKeysym As Integer In aKeysyms
+            XTestFakeKeyEvent(pDisplay, XKeysymToKeycode(pDisplay, New IntPtr(iKeysym)), 1, IntPtr.Zero)
+        Next
+        For Each iKeysym As Integer In aKeysyms.Reverse
+            XTestFakeKeyEvent(pDisplay, XKeysymToKeycode(pDisplay, New IntPtr(iKeysym)), 0, IntPtr.Zero)
+        Next
+        XCloseDisplay(pDisplay)
+        Dim dEnd As Date = Now.AddSeconds(1)
+        Do While Now < dEnd
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
     ''' <summary>Raises a control's KeyDown as a key with modifiers (Ctrl+A) would.</summary>
     Public Shared Sub KeyDown(ByVal oControl As Control, ByVal eKeys As Keys)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oControl, {New KeyEventArgs(eKeys)})
