@@ -151,12 +151,12 @@ Public Class DataGridViewEx
         End Try
     End Sub
 
+    Private _PasteKeyDown As Boolean = False
     ''' <summary>
     ''' Mono's grid begins editing on any letter key, Ctrl+V too, and hands the key to the cell's text
     ''' box before KeyDown. Ctrl+V is raised to KeyDown here instead, once, and its key up is kept from
     ''' the grid, so that it pastes through DataGridViewEx_KeyDown as on Windows.
     ''' </summary>
-    Private _PasteKeyDown As Boolean = False
     Protected Overrides Function ProcessKeyEventArgs(ByRef m As Message) As Boolean
         Const WM_KEYDOWN As Integer = &H100, WM_KEYUP As Integer = &H101
         If m.Msg = WM_KEYDOWN AndAlso CType(m.WParam.ToInt32, Keys) = Keys.V AndAlso ModifierKeys = Keys.Control AndAlso Not IsCurrentCellInEditMode Then
