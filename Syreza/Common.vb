@@ -59,8 +59,10 @@ Module Common
                             ' The comparison ignores case, so ".SQL" matches "*.sql".
                             If UCase(My.Computer.FileSystem.GetFileInfo(sPath).Extension) = UCase("." & sSplit(1)) Then
                                 FS_FileList.Add(sPath)
+                                Exit For
                             ElseIf UCase(sSplit(1)) = "*" Then
                                 FS_FileList.Add(sPath)
+                                Exit For
                             End If
 
                         End If
@@ -73,7 +75,9 @@ Module Common
             flLs = FS_FileList
 
         Catch ex As Exception
-
+            ' A search that fails (an unreadable subfolder, an invalid pattern) gives the files
+            ' listed before the error, not Nothing.
+            flLs = FS_FileList
         End Try
 
         Return flLs
@@ -119,6 +123,7 @@ Module Common
                             FS_CheckSaveFile = ""
                         End If
                     End With
+                    sdgOpn.Dispose()
 
                 Case DialogResult.Cancel
                     FS_CheckSaveFile = ""

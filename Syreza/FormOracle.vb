@@ -1,3 +1,5 @@
+Imports System.Security.Cryptography
+
 Partial Class FormOracle
 
     Private hConnectString As Hashtable
@@ -203,7 +205,8 @@ Partial Class FormOracle
 
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
         Try
-            Me.hConnectString.Remove(Me.txtName.Text)
+            ' The selected logon is removed, whatever the name field now says.
+            Me.hConnectString.Remove(IsNothingEx(Me.lstHost.SelectedItem, ""))
 
             Me.txtName.Text = ""
             Me.txtUser.Text = ""
@@ -272,7 +275,8 @@ Partial Class FormOracle
 
         oraStr = My.Computer.FileSystem.ReadAllText(sPath, System.Text.Encoding.Default)
 
-        tnsnames = Split(oraStr, vbCrLf)
+        ' A file with LF line ends (written on Unix) splits as well as one with CR LF.
+        tnsnames = Split(Replace(oraStr, vbCrLf, vbLf), vbLf)
 
         For i = 0 To UBound(tnsnames)
             bIsOk = True
@@ -333,7 +337,7 @@ Partial Class FormOracle
             oraDBInfo = CType(pair.Value, OracleConnectString)
 
             Set_ini_String(sApp, CStr(i) & ":Key", CStr(pair.Key), sPath)
-            Set_ini_String(sApp, CStr(i) & ":Val", oraDBInfo.User & "|" & oraDBInfo.Pass & "|" & oraDBInfo.Host, sPath)
+            Set_ini_String(sApp, CStr(i) & ":Val", oraDBInfo.User & "|" & Protect_Pass(oraDBInfo.Pass) & "|" & oraDBInfo.Host, sPath)
             i += 1
 
 
@@ -369,7 +373,7 @@ Partial Class FormOracle
                 With oraConnStr
                     .Name = sKey
                     .User = sVal(0)
-                    .Pass = sVal(1)
+                    .Pass = Unprotect_Pass(sVal(1))
                     .Host = sVal(2)
                 End With
 
@@ -382,6 +386,26 @@ Partial Class FormOracle
 
         Get_ini_Oracle = hDB
 
+    End Function
+
+    ''
+    '' The password is kept in the ini file encrypted for the current Windows user (data
+    '' protection), as Base64, so that it can be read back only by that user.
+    ''
+    Private Function Protect_Pass(ByVal sPass As String) As String
+        Return Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(IsNothingEx(sPass, "")), Nothing, DataProtectionScope.CurrentUser))
+    End Function
+
+    ''
+    '' A value that does not decrypt, as an ini file written before the encryption holds, is the
+    '' password itself.
+    ''
+    Private Function Unprotect_Pass(ByVal sPass As String) As String
+        Try
+            Return System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(sPass), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return sPass
+        End Try
     End Function
 
     Private Sub Call_Oracle_Connect()

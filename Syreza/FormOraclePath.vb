@@ -64,6 +64,9 @@ Public Class FormOraclePath
 
             Call Me.Close()
         Catch ex As Exception
+            ' The form stays open with the message, so that the paths can be saved again.
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Cancel = True
         End Try
     End Sub
 End Class

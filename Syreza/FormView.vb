@@ -259,6 +259,7 @@ Public Class FormView
         Try
             Call Me.Show_FormOption(Setting)
         Catch ex1 As Exception
+            MessageBox.Show(ex1.Message, _Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 #End Region
@@ -442,15 +443,19 @@ Public Class FormView
             Next
 
             ' The user's clipboard is saved before Clear and restored after the paste.
+            ' It is restored also when the paste fails.
             Dim data As New ClipBoardEx
             data.Get_Data()
-            Clipboard.Clear()
-            'クリップボードイメージのコピーに失敗する場合がある
-            If sbData.ToString <> "" Then
-                Clipboard.SetText(sbData.ToString)
-                objSheets.Paste()
-            End If
-            data.Set_Data()
+            Try
+                Clipboard.Clear()
+                'クリップボードイメージのコピーに失敗する場合がある
+                If sbData.ToString <> "" Then
+                    Clipboard.SetText(sbData.ToString)
+                    objSheets.Paste()
+                End If
+            Finally
+                data.Set_Data()
+            End Try
 
             'セルを選択しておかないとクリップボードへの付加がいつまでたっても消えてくれない
             objSheets.Cells(1, 1).Select()

@@ -162,8 +162,8 @@ Public Class ListViewEx
             For i = 0 To item_Array.Length - 1 '最後の行まで
                 ' Folders are searched including their subfolders.
                 For Each loop_Item In FS_FileList(item_Array(i), True, filter_array)
-                    '未追加の場合
-                    If MyBase.FindItemWithText(loop_Item) Is Nothing Then
+                    '未追加の場合 (the whole text, not a prefix: "a.txt" is not "a.txt.bak")
+                    If MyBase.Items.Count = 0 OrElse MyBase.FindItemWithText(loop_Item, True, 0, False) Is Nothing Then
                         files_List.Add(loop_Item)
                     End If
                 Next

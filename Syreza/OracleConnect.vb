@@ -194,7 +194,7 @@ Public Class OracleConnect
             ' The path settings are read back after the dialog closes, whether it was saved or
             ' cancelled.
             .OraclePath = _OraclePath
-            .ShowDialog()
+            Show_FormOraclePath = (.ShowDialog() = DialogResult.OK)
             _OraclePath = .OraclePath
             .Dispose()
         End With

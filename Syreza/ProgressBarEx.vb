@@ -213,13 +213,14 @@ Public Class ProgressBarEx : Inherits System.Windows.Forms.UserControl
 #End Region
     ''' <summary>
     ''' lblBase is anchored to all sides. Matching lblValue's size to it keeps both centred captions
-    ''' in the same place.
+    ''' in the same place. The fill is anchored left only, so its width is set again from the value.
     ''' </summary>
     Private Sub ProgressBarEx_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         With lblValue
             .Width = lblBase.Width
             .Height = lblBase.Height
         End With
+        Set_Values()
     End Sub
 #End Region
 
@@ -234,9 +235,10 @@ Public Class ProgressBarEx : Inherits System.Windows.Forms.UserControl
     Private Sub Set_Values()
         Dim BaseWidth, ValueWidth As Double
         ' Fraction of the range that is filled. For example, Minimum 0, Maximum 100 and Value 35
-        ' give 0.35, so a 100-pixel base gets a 35-pixel fill.
+        ' give 0.35, so a 100-pixel base gets a 35-pixel fill. An empty range (Maximum = Minimum)
+        ' gives 0 / 0, which is drawn empty.
         ValueWidth = ((_Value - _Minimum) / (_Maximum - _Minimum))
-        If ValueWidth < 0 Then ValueWidth = 0
+        If ValueWidth < 0 OrElse Double.IsNaN(ValueWidth) Then ValueWidth = 0
         If ValueWidth >= 1 Then ValueWidth = 1
         picValue.Width = picBase.Width * ValueWidth
         If ValueWidth = 1 Then

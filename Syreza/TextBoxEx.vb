@@ -88,6 +88,12 @@ Public Class TextBoxEx
     Private Sub TextBoxEx_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         bCtrl = e.Control
         bAlt = e.Alt
+        ' Ctrl+V and Shift+Insert paste through TextPaste also where the box would paste them
+        ' itself and send no WM_PASTE (under Mono).
+        If e.KeyData = (Keys.Control Or Keys.V) OrElse e.KeyData = (Keys.Shift Or Keys.Insert) Then
+            RaiseEvent TextPaste(Me, New System.EventArgs())
+            e.SuppressKeyPress = True
+        End If
     End Sub
 
     Private Sub TextBoxEx_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
@@ -123,11 +129,15 @@ Public Class TextBoxEx
         Dim sb As System.Text.StringBuilder
         Dim c, ch As Char
 
+        ' A read-only box takes no paste.
+        If Me.ReadOnly Then Exit Sub
 
         s = Clipboard.GetText
 
         sb = New System.Text.StringBuilder
         For Each c In s.ToCharArray
+            ' A tab is dropped unless FormatTAB allows it, as KeyPress does for a typed one.
+            If c = vbTab And Me.FormatTAB = False Then Continue For
 
             ch = Set_Format(c)
             ' Chr(0) means Set_Format rejected the character, so it is dropped rather than

@@ -34,7 +34,8 @@ Module mdlExcel
 
     Public Function XLS_Open_Add() As Boolean
         XLS_Open_Add = False
-        XLS_Create_App()
+        ' An application still held from an earlier open is used again, not left running.
+        If xlApp Is Nothing Then XLS_Create_App()
         xlBooks = xlApp.Workbooks
         xlBook = xlBooks.Add
         XLS_Open_Add = True

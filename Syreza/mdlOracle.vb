@@ -126,17 +126,19 @@ Public Module mdlOracle
             sSQL.Append("         T1.OBJECT_NAME || DECODE(SUBOBJECT_NAME , NULL, NULL, '.' || SUBOBJECT_NAME) AS OBJECT_NAME ")
             ' A missing comment becomes a single space, so COMMENTS is never NULL here.
             sSQL.Append(",        NVL(T2.COMMENTS,' ') AS COMMENTS ")
-            sSQL.Append("FROM     ALL_OBJECTS T1 , USER_TAB_COMMENTS T2 ")
-            ' Quotes in the owner are doubled. Because LIKE is used, any % or _ in sUser still
-            ' acts as a wildcard.
-            sSQL.Append("WHERE    T1.OWNER LIKE '" & Replace(sUser, "'", "''") & "' ")
+            ' The comments are the owner's, not the connected user's.
+            sSQL.Append("FROM     ALL_OBJECTS T1 , ALL_TAB_COMMENTS T2 ")
+            ' Quotes in the owner are doubled. The owner is compared whole and upper-cased, as
+            ' Oracle stores an unquoted user name, so an _ in it is no wildcard.
+            sSQL.Append("WHERE    T1.OWNER = '" & UCase(Replace(sUser, "'", "''")) & "' ")
             Select Case iObjectType
                 Case ObjectType.Table
                     sSQL.Append("AND      T1.OBJECT_TYPE = 'TABLE' ")
                 Case ObjectType.View
                     sSQL.Append("AND      T1.OBJECT_TYPE = 'VIEW' ")
             End Select
-            ' The (+) outer join keeps objects that have no row in USER_TAB_COMMENTS.
+            ' The (+) outer join keeps objects that have no row in ALL_TAB_COMMENTS.
+            sSQL.Append("AND      T2.OWNER(+) = T1.OWNER ")
             sSQL.Append("AND      T2.TABLE_NAME(+) = T1.OBJECT_NAME ")
             ' Leaves out recycle-bin objects, whose names start with BIN$.
             sSQL.Append("AND      T1.OBJECT_NAME NOT LIKE 'BIN$%' ")

@@ -59,7 +59,9 @@ Public Class DbTests
         Assert.Equal("SCOTT/TIGER@XE", sTarget)
         Dim sIni As String = IO.File.ReadAllText(OracleIniPath)
         Assert.Contains("0:Key=scott@XE", sIni)
-        Assert.Contains("0:Val=SCOTT|TIGER|XE", sIni)
+        ' The password is kept encrypted, and read back below.
+        Assert.Matches("0:Val=SCOTT\|[A-Za-z0-9+/=]{20,}\|XE", sIni)
+        Assert.DoesNotContain("TIGER", sIni)
         Assert.DoesNotContain("other", sIni)
 
         ' The next start reads the logon back and fills the fields from it.

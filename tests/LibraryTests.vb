@@ -50,19 +50,78 @@ Public Class LibraryTests
 
     <Fact>
     Public Sub TextBoxKeepsOnlyTheCharactersThatItsPatternTakes()
-        Dim sText As String = ""
+        Dim sText As String = "", sPasted As String = ""
         Dim ui As New UI
         ui.Run(Sub()
                    Dim oForm As New Form
                    Dim oBox As New TextBoxEx With {.FormatPattern = "%9%", .FormatCase = TextBoxEx.FormatCases.Upper}
-                   oForm.Controls.Add(oBox)
+                   Dim oNoTab As New TextBoxEx With {.FormatTAB = False, .FormatCase = TextBoxEx.FormatCases.Upper, .Top = 30}
+                   oForm.Controls.AddRange({oBox, oNoTab})
                    oForm.Show()
                    UI.Type(oBox, "a1b2")
                    sText = oBox.Text
+                   ' Ctrl+V, pressed on the keyboard, goes through the same rules as typing.
+                   Clipboard.SetText("a" & vbTab & "b")
+                   UI.PressKeys(oNoTab, &HFFE3, &H76)
+                   sPasted = oNoTab.Text
                    oForm.Close()
                End Sub)
         Assert.Equal("12", sText)
+        Assert.Equal("AB", sPasted)
     End Sub
+
+    <Fact>
+    Public Sub ProgressBarFillFollowsTheValueTheWidthAndAnEmptyRange()
+        Dim lWidths As New List(Of Integer)
+        Dim ui As New UI
+        ui.Run(Sub()
+                   Dim oForm As New Form
+                   Dim oBar As New ProgressBarEx With {.Width = 100}
+                   oForm.Controls.Add(oBar)
+                   oForm.Show()
+                   oBar.Value = 50
+                   lWidths.Add(oBar.picValue.Width)
+                   oBar.Width = 200
+                   lWidths.Add(oBar.picValue.Width)
+                   oBar.Maximum = 0
+                   oBar.Value = 0
+                   lWidths.Add(oBar.picValue.Width)
+                   oForm.Close()
+               End Sub)
+        Assert.Equal({50, 100, 0}, lWidths)
+    End Sub
+
+    <Fact>
+    Public Sub ListDropsTheFilesOfAFolderWhoseSubfolderCannotBeRead()
+        Dim sFolder As String = NewFolder("drop")
+        Dim sFile As String = IO.Path.Combine(sFolder, "a.txt")
+        IO.File.WriteAllText(sFile, "")
+        Dim sSub As String = IO.Path.Combine(sFolder, "sub")
+        IO.Directory.CreateDirectory(sSub)
+        ' A subfolder named in Shift_JIS (資料), as an archive from Windows leaves it: Mono cannot read it.
+        Dim aUnread() As Byte = Text.Encoding.UTF8.GetBytes(sSub & "/").Concat({CByte(&H8E), CByte(&H91), CByte(&H97), CByte(&HBF), CByte(0)}).ToArray
+        mkdir(aUnread, &O755)
+        Dim sDropped As String = "", bCursorBack As Boolean
+        Dim ui As New UI
+        Try
+            ui.Run(Sub()
+                       Dim oList As New ListViewEx With {.FileDrop = True, .FileDropFilter = "txt"}
+                       AddHandler oList.DragDropFinish, Sub(s, aFiles) sDropped = String.Join("|", aFiles)
+                       Dim oCursor As Cursor = oList.Cursor
+                       Dim oData As New DataObject(DataFormats.FileDrop, {sSub, sFile})
+                       GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oList, {New DragEventArgs(oData, 0, 0, 0, DragDropEffects.All, DragDropEffects.All)})
+                       bCursorBack = oList.Cursor Is oCursor
+                   End Sub)
+        Finally
+            ' Mono could not remove it with the folder.
+            rmdir(aUnread)
+        End Try
+        Assert.Equal(sFile, sDropped)
+        Assert.True(bCursorBack)
+    End Sub
+
+    Private Declare Function mkdir Lib "libc" (ByVal aPath() As Byte, ByVal iMode As Integer) As Integer
+    Private Declare Function rmdir Lib "libc" (ByVal aPath() As Byte) As Integer
 
     <Fact>
     Public Sub IniKeysAreFoundWhateverTheirCaseAndNothingRemovesAKeyOrASection()
