@@ -263,6 +263,7 @@ Public Class OracleConnect
             Else
                 Show_OracleHost = False
             End If
+            .Dispose()
         End With
     End Function
     '|MRComObject
