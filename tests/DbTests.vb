@@ -47,6 +47,8 @@ Public Class DbTests
                                              UI.Send(o.lstHost, &H100, Keys.Enter)
                                          End Sub)
                   End Function)
+        ' The main window is closed once the logon dialog has returned and the tables are listed.
+        ui.Answer(Function(f) TypeOf f Is Form1 AndAlso CType(f, Form1).OracleConnect.IsConnect)
         Dim sTarget As String = ""
         OnMain(ui, Sub(f)
                        sTarget = f.txtTarget.Text
@@ -181,6 +183,8 @@ Public Class DbTests
         Dim sFolder As String = IO.Path.Combine(NewFolder("make"), "out")
         Dim ui As UI = StartLoggedOn()
         OnMain(ui, Sub(f)
+                       ' A table comment as the database may hold it, with cmd's special characters.
+                       f.lvwTable.FindItemWithText("DEPT").SubItems(1).Text = "部門 <A&B> 100%"
                        f.btnSelAll.PerformClick()
                        f.txtDat.Text = sFolder
                        f.chkDatMaker.Checked = True
@@ -214,10 +218,13 @@ Public Class DbTests
                      Split(IO.File.ReadAllText(IO.Path.Combine(sFolder, "EMP.dat")), vbCrLf))
         Dim sBat As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "_SqlLoaderPlus.bat"))
         Assert.Contains(vbCrLf & "SET ORA_SQLLDR=C:\ora\bin\sqlldr.exe" & vbCrLf & "SET LOG_DIR=" & sFolder & "\" & vbCrLf, sBat)
-        Assert.Contains(vbCrLf & "echo   DOCS (文書)" & vbCrLf & "echo   EMP (社員)" & vbCrLf, sBat)
+        Dim sEchoes As String = vbCrLf & "echo   DEPT (部門 ^<A^&B^> 100%%)" & vbCrLf & "echo   DOCS (文書)" & vbCrLf & "echo   EMP (社員)" & vbCrLf
+        Assert.Contains(sEchoes, sBat)
         Assert.Contains(vbCrLf & "%ORA_SQLLDR% %TARGET% control=EMP.ctl log=%LOG_DIR%EMP.log bad=%BAD_DIR%EMP.bad discard=%DSC_DIR%EMP.dsc" & vbCrLf, sBat)
         Assert.EndsWith(vbCrLf & "PAUSE" & vbCrLf & ":EXIT" & vbCrLf & vbCrLf, sBat)
-        Assert.Contains(vbCrLf & "SET ORA_SQLPLS=C:\ora\bin\sqlplus.exe" & vbCrLf & "SET TARGET=SCOTT/TIGER@XE" & vbCrLf, IO.File.ReadAllText(IO.Path.Combine(sFolder, "_DatMaker.bat")))
+        Dim sMakerBat As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "_DatMaker.bat"))
+        Assert.Contains(vbCrLf & "SET ORA_SQLPLS=C:\ora\bin\sqlplus.exe" & vbCrLf & "SET TARGET=SCOTT/TIGER@XE" & vbCrLf, sMakerBat)
+        Assert.Contains(sEchoes, sMakerBat)
         Dim sMaker As String = IO.File.ReadAllText(IO.Path.Combine(sFolder, "DatMaker.sql"))
         Assert.Contains(vbCrLf & "spool EMP.dat" & vbCrLf & "Select EMPNO || ',' || " & vbCrLf & "'""' || REPLACE(""ENAME"",'""','""""') || '""' || ',' || " & vbCrLf, sMaker)
         Assert.Contains(vbCrLf & "TO_CHAR(UPDATED_AT,'yyyy/mm/dd hh24:mi:ss.ff6') as sSQL" & vbCrLf, sMaker)
