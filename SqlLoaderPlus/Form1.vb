@@ -197,7 +197,11 @@ Public Class Form1
                 Exit Sub
             End If
 
-            ' Check_Folder also lets an empty save folder through, because it accepts empty paths.
+            ' Check_Folder accepts an empty path, but every file goes into the save folder.
+            If txtDat.Text = "" Then
+                MsgBox("Datファイルの出力先を設定しなおしてください。", MsgBoxStyle.Exclamation, "SqlLoader支援")
+                Exit Sub
+            End If
             If Check_Folder(txtDat.Text, "Dat") = False Then Exit Sub
             If chkBat.Checked Then
                 If Check_Folder(txtLog.Text, "Log") = False Then Exit Sub
@@ -334,28 +338,27 @@ Public Class Form1
             If FS_FileExists(sCtlPath) = False Then Exit Sub
 
             Me.Cursor = Cursors.AppStarting
-            Dim frm As New FormView
-            With frm
-                .ColumnName = New List(Of String)
-                .ColumnCommnet = New List(Of String)
-                .ColumnDataType = New List(Of String)
-                .ColumnFormat = New List(Of String)
-                .GridData = New List(Of String())
+            Using frm As New FormView
+                With frm
+                    .ColumnName = New List(Of String)
+                    .ColumnCommnet = New List(Of String)
+                    .ColumnDataType = New List(Of String)
+                    .ColumnFormat = New List(Of String)
+                    .GridData = New List(Of String())
 
-                ' Read_CTL fills the lists of frm through ByRef parameters.
-                If Me.Read_CTL(sCtlPath, .TableName, .TableComment, .ColumnName, .ColumnCommnet, .ColumnDataType, .ColumnFormat, .GridData) Then
-                    .Title = "SqlLoader支援"
-                    .ExeName = "SqlLoaderPlus"
-                    .iniPath = PATH.ini
-                    .Text = Me.Text & " - 制御ファイル読み込み"
-                    .Location = Me.Location
-                    .WindowState = Me.WindowState
-                    .Size = Me.Size
-                    .ShowDialog()
-                End If
-
-                .Dispose()
-            End With
+                    ' Read_CTL fills the lists of frm through ByRef parameters.
+                    If Me.Read_CTL(sCtlPath, .TableName, .TableComment, .ColumnName, .ColumnCommnet, .ColumnDataType, .ColumnFormat, .GridData) Then
+                        .Title = "SqlLoader支援"
+                        .ExeName = "SqlLoaderPlus"
+                        .iniPath = PATH.ini
+                        .Text = Me.Text & " - 制御ファイル読み込み"
+                        .Location = Me.Location
+                        .WindowState = Me.WindowState
+                        .Size = Me.Size
+                        .ShowDialog()
+                    End If
+                End With
+            End Using
         Catch ex As Exception
             Err_Exception(ex)
         Finally
@@ -592,7 +595,7 @@ Public Class Form1
         For iCnt As Integer = 0 To tBgw.lTableName.Count - 1
             sb.Append("echo   " & tBgw.lTableName(iCnt))
             If tBgw.lTableComments(iCnt) <> "" Then
-                sb.Append(" (" & tBgw.lTableComments(iCnt) & ")")
+                sb.Append(" (" & Batch_Echo(tBgw.lTableComments(iCnt)) & ")")
             End If
             sb.AppendLine()
         Next
@@ -617,6 +620,18 @@ Public Class Form1
 
         FS_WriteText(psPath, sb.ToString, True, False)
     End Sub
+
+    ''' <summary>
+    ''' The text as an echo line of a batch file shows it: cmd's ^ &amp; | &lt; &gt; are escaped
+    ''' with ^, and % is written %%, so that a comment runs no command and expands no variable.
+    ''' </summary>
+    Private Function Batch_Echo(ByVal psText As String) As String
+        Dim sText As String = Replace(psText, "^", "^^")
+        For Each sChar As String In {"&", "|", "<", ">"}
+            sText = Replace(sText, sChar, "^" & sChar)
+        Next
+        Return Replace(sText, "%", "%%")
+    End Function
 
     ''' <summary>テーブル単位の情報を取得</summary>
     Private Function Get_Table(ByVal psTable As String) As Boolean
@@ -908,7 +923,7 @@ Public Class Form1
         For iCnt As Integer = 0 To tBgw.lTableName.Count - 1
             sb.Append("echo   " & tBgw.lTableName(iCnt))
             If tBgw.lTableComments(iCnt) <> "" Then
-                sb.Append(" (" & tBgw.lTableComments(iCnt) & ")")
+                sb.Append(" (" & Batch_Echo(tBgw.lTableComments(iCnt)) & ")")
             End If
             sb.AppendLine()
         Next

@@ -22,9 +22,10 @@ Module mdlFileSystem
                 ' Each argument may be a file or a folder, and folders are searched with all
                 ' subfolders.
                 For Each sFileName In sArgs
-                    ' If FS_FileList returns Nothing, AddRange throws. The Catch then leaves the
-                    ' whole result as Nothing, even if earlier arguments matched.
-                    sRtn.AddRange(FS_FileList(sFileName, True, sExtention))
+                    ' An argument whose search fails (FS_FileList gives Nothing) adds no file, and the
+                    ' other arguments' files are kept.
+                    Dim lFiles As List(Of String) = FS_FileList(sFileName, True, sExtention)
+                    If lFiles IsNot Nothing Then sRtn.AddRange(lFiles)
                 Next
 
                 ' With no arguments or no matching files the result is Nothing, never an empty
@@ -161,7 +162,8 @@ Module mdlFileSystem
                         sRtn.Add(sFile.ToString)
                     Next
                 Else
-                    For Each sFile As Object In My.Computer.FileSystem.GetFiles(sPath, iSerOpt, sExten)
+                    ' ".csv" is searched as "*.csv", as the single-file branch below reads it.
+                    For Each sFile As Object In My.Computer.FileSystem.GetFiles(sPath, iSerOpt, Array.ConvertAll(sExten, Function(s) If(s.StartsWith("."), "*" & s, s)))
                         sRtn.Add(sFile.ToString)
                     Next
                 End If
@@ -503,8 +505,8 @@ Module mdlFileSystem
         Dim iSta_pos As Integer = -1
         Dim iEnd_pos As Integer = -1
 
-        ' Only the first %...% pair is expanded, and the text after the closing % is appended
-        ' unchanged. For example, "%TEMP%\x.csv" becomes the value of TEMP followed by "\x.csv".
+        ' Only the first %...% pair is expanded; the text before and after it is kept. For
+        ' example, "C:\%USER%\x.csv" becomes "C:\" followed by the value of USER and "\x.csv".
         iSta_pos = sPath.IndexOf("%")
         If iSta_pos < 0 Then
             Return sRtnPath
@@ -519,13 +521,11 @@ Module mdlFileSystem
         Dim sEnvKey As String
         sEnvKey = sPath.Substring(iSta_pos + 1, (iEnd_pos - iSta_pos) - 1)
 
-        Dim EnvLocal As System.Collections.IDictionary
-        EnvLocal = System.Environment.GetEnvironmentVariables()
-
-        ' Unlike the other helpers here, this has no Try, so any exception from the lookup reaches
-        ' the caller.
-        Dim sEnvValue As String = EnvLocal(sEnvKey).ToString
-        sRtnPath = sEnvValue & sPath.Substring(iEnd_pos + 1)
+        ' The variable is looked up as the system names it (on Windows, whatever its case). One
+        ' that is not set leaves the path as given, as cmd does.
+        Dim sEnvValue As String = System.Environment.GetEnvironmentVariable(sEnvKey)
+        If sEnvValue Is Nothing Then Return sRtnPath
+        sRtnPath = sPath.Substring(0, iSta_pos) & sEnvValue & sPath.Substring(iEnd_pos + 1)
 
         Return sRtnPath
 

@@ -137,8 +137,9 @@ Module mdlOracle
             sSql.Append(",        NVL(T2.COMMENTS,' ') AS COMMENTS ")
             sSql.Append("FROM     ALL_OBJECTS T1 , USER_TAB_COMMENTS T2 ")
 
-            ' Single quotes are doubled so the user name stays inside the SQL literal.
-            sSql.Append("WHERE    T1.OWNER LIKE '" & Replace(sUser, "'", "''") & "' ")
+            ' Single quotes are doubled so the user name stays inside the SQL literal. It is compared
+            ' whole and upper-cased, as Oracle stores an unquoted user name, so an _ is no wildcard.
+            sSql.Append("WHERE    T1.OWNER = '" & UCase(Replace(sUser, "'", "''")) & "' ")
             Select Case iObjectType
                 Case ObjectType.Table
                     sSql.Append("AND      T1.OBJECT_TYPE = 'TABLE' ")

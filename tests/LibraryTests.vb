@@ -1,6 +1,6 @@
 Imports Syreza
 
-''' <summary>The Syreza controls and helpers that the jobs rest on.</summary>
+''' <summary>The Syreza controls and the helpers that the jobs rest on.</summary>
 Public Class LibraryTests
 
     <Fact>
@@ -151,6 +151,17 @@ Public Class LibraryTests
         Assert.True(IsNumber("6"))
         Assert.False(IsNumber("6 WITH TIME ZONE"))
         Assert.Equal("x", IsNothingEx(DBNull.Value, "x"))
+    End Sub
+
+    <Fact>
+    Public Sub FileHelpersExpandAVariableInsideAPathAndListAFolderByExtension()
+        Environment.SetEnvironmentVariable("SLP_TEST_DIR", "data")
+        Assert.Equal("/srv/data/x.csv", Global.SqlLoaderPlus.FS_ENV_TO_PATH("/srv/%SLP_TEST_DIR%/x.csv"))
+        Assert.Equal("/srv/%SLP_NOT_SET%/x.csv", Global.SqlLoaderPlus.FS_ENV_TO_PATH("/srv/%SLP_NOT_SET%/x.csv"))
+        Dim sFolder As String = NewFolder("list")
+        IO.File.WriteAllText(IO.Path.Combine(sFolder, "a.csv"), "")
+        IO.File.WriteAllText(IO.Path.Combine(sFolder, "b.txt"), "")
+        Assert.Equal({IO.Path.Combine(sFolder, "a.csv")}, Global.SqlLoaderPlus.FS_FileList(sFolder, False, {".csv"}))
     End Sub
 
 End Class
