@@ -59,7 +59,7 @@ Partial Class FormOracle
         End Try
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormOracle_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim pair As DictionaryEntry
 
@@ -246,7 +246,7 @@ Partial Class FormOracle
     End Sub
 
     Private Sub Set_cboHost_TnsNames(ByVal sTnsNamesOra As String)
-        Dim oTnsList As New List(Of String)
+        Dim oTnsList As List(Of String)
         Dim sTnsParse As String
 
         oTnsList = Get_TnsNames(sTnsNamesOra)
@@ -377,7 +377,7 @@ Partial Class FormOracle
                     .Host = sVal(2)
                 End With
 
-                hDB(CObj(sKey)) = oraConnStr
+                hDB(sKey) = oraConnStr
 
 
             Next

@@ -14,7 +14,7 @@ Public Class FormOraclePath
     ''' Exceptions are swallowed here. If copying the paths fails, the .exe filters below are also
     ''' skipped, and those boxes keep the designer's "*" filter.
     ''' </summary>
-    Private Sub frmOption_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormOraclePath_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             With _OraclePath
                 txtTnsNames.Text = .TnsNamesOra
@@ -44,10 +44,10 @@ Public Class FormOraclePath
     End Sub
 
     ''' <summary>
-    ''' Key names under the PATH section must match the ones Get_Oracel_Path in OracleConnect reads
+    ''' Key names under the PATH section must match the ones Get_Oracle_Path in OracleConnect reads
     ''' back, or saved paths are not picked up on the next start.
     ''' </summary>
-    Private Sub frmOption_FormClose_Save(ByVal sender As System.Object, ByVal e As System.EventArgs, ByRef Cancel As Boolean) Handles MyBase.FormClose_Save
+    Private Sub FormOraclePath_FormClose_Save(ByVal sender As System.Object, ByVal e As System.EventArgs, ByRef Cancel As Boolean) Handles MyBase.FormClose_Save
         Try
             With _OraclePath
                 .TnsNamesOra = txtTnsNames.Text

@@ -141,7 +141,7 @@ Public Class OracleConnect
         InitializeComponent()
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
-        Call Get_Oracel_Path()
+        Call Get_Oracle_Path()
 
         Call Set_Button_Image(True)
     End Sub
@@ -212,7 +212,7 @@ Public Class OracleConnect
 
     '-----------------------------------
     '|Oracle実行パス取得
-    Private Sub Get_Oracel_Path()
+    Private Sub Get_Oracle_Path()
 
         With _OraclePath
 
@@ -221,12 +221,12 @@ Public Class OracleConnect
             ' PATH discovery must run before the INI reads below, because its results are passed
             ' to them. TnsNames is derived two levels up from sqlplus.exe: C:\ora\bin\sqlplus.exe
             ' gives C:\ora\network\ADMIN\tnsnames.ora.
-            .SqlPlus = Get_ENV_PATH("sqlplus.exe")
-            .SqlPlusW = Get_ENV_PATH("sqlplusw.exe")
-            .SqlLoader = Get_ENV_PATH("sqlldr.exe")
+            .SqlPlus = Get_ENV_PATH(C_ORA_PLUS_EXE)
+            .SqlPlusW = Get_ENV_PATH(C_ORA_PLUSW_EXE)
+            .SqlLoader = Get_ENV_PATH(C_ORA_ROADER_EXE)
             If My.Computer.FileSystem.FileExists(.SqlPlus) Then
-                Dim strKot As String = My.Computer.FileSystem.GetParentPath(.SqlPlus)
-                .TnsNamesOra = My.Computer.FileSystem.GetParentPath(strKot) & "\network\ADMIN\tnsnames.ora"
+                Dim strBinDir As String = My.Computer.FileSystem.GetParentPath(.SqlPlus)
+                .TnsNamesOra = My.Computer.FileSystem.GetParentPath(strBinDir) & "\network\ADMIN\tnsnames.ora"
             Else
                 .TnsNamesOra = ""
             End If
