@@ -102,11 +102,11 @@ Public Class DataGridViewEx
     ''' <summary>
     ''' クリップボードのテキストから貼り付けを行う
     ''' </summary>
-    ''' <param name="String1"></param>
+    ''' <param name="sText"></param>
     ''' <param name="bSelection"></param>
     ''' <param name="bSelected"></param>
-    Public Sub Paste(Optional ByVal String1 As String = "", Optional ByVal bSelection As Boolean = False, Optional ByVal bSelected As Boolean = True)
-        Try : DGV_Pasete(Me, String1, bSelection, bSelected) : Catch Ex As Exception : End Try
+    Public Sub Paste(Optional ByVal sText As String = "", Optional ByVal bSelection As Boolean = False, Optional ByVal bSelected As Boolean = True)
+        Try : DGV_Paste(Me, sText, bSelection, bSelected) : Catch Ex As Exception : End Try
     End Sub
 
     ''' <summary>
@@ -227,24 +227,24 @@ Public Class DataGridViewEx
     ''' クリップボードのテキストから貼り付けを行う
     ''' </summary>
     ''' <param name="oDGV"></param>
-    ''' <param name="String1"></param>
+    ''' <param name="sText"></param>
     ''' <param name="bSelection"></param>
-    Private Sub DGV_Pasete(ByVal oDGV As DataGridView, _
-                           Optional ByVal String1 As String = "", _
-                           Optional ByVal bSelection As Boolean = False, _
-                           Optional ByVal bSelected As Boolean = True)
-        Dim String2 As String = String1
-        If String2 = "" Then String2 = Clipboard.GetText
+    Private Sub DGV_Paste(ByVal oDGV As DataGridView, _
+                          Optional ByVal sText As String = "", _
+                          Optional ByVal bSelection As Boolean = False, _
+                          Optional ByVal bSelected As Boolean = True)
+        Dim sPaste As String = sText
+        If sPaste = "" Then sPaste = Clipboard.GetText
 
         '改行コードでsplit->row行へ(最後の改行が最終空改行にならないように調整)
-        String2 = String2.Replace(vbCrLf, vbLf)
+        sPaste = sPaste.Replace(vbCrLf, vbLf)
         ' CRLF is folded first so that it does not turn into two breaks here.
-        String2 = String2.Replace(vbCr, vbLf)
+        sPaste = sPaste.Replace(vbCr, vbLf)
         ' An empty text makes this Substring throw; the Try in Paste swallows it, so nothing is
         ' pasted. One trailing line break is dropped so it does not add an empty row, e.g.
         ' "a<TAB>b CRLF c CRLF" gives the two rows "a<TAB>b" and "c".
-        If String2.Substring(String2.Length - 1, 1) = vbLf Then String2 = String2.Remove(String2.Length - 1, 1)
-        Dim Strs1() As String = Split(String2, vbLf)
+        If sPaste.Substring(sPaste.Length - 1, 1) = vbLf Then sPaste = sPaste.Remove(sPaste.Length - 1, 1)
+        Dim sLines() As String = Split(sPaste, vbLf)
         'タブコードでsplit->col列へ
         Dim SelectionCell As DGV_Cell
         ' Top-left of the selection. With no current cell this is -1,-1, the first cell write
@@ -270,7 +270,7 @@ Public Class DataGridViewEx
             i = 1
         End If
         Dim DGVRowIndex As Integer = SelectionSt.Row
-        For Each String3 As String In Strs1
+        For Each sLine As String In sLines
             ' Past the last writable row, a row is added only with AutoAddRow; otherwise the
             ' remaining lines are ignored.
             If DGVRowIndex > oDGV.RowCount - i Then
@@ -283,8 +283,8 @@ Public Class DataGridViewEx
             If bSelection And SelectionCell.Row < DGVRowIndex Then Exit For
             Dim DGVColumnIndex As Integer = SelectionSt.Col
 
-            Dim Strs2() As String = Split(String3, vbTab)
-            For Each String4 As String In Strs2
+            Dim sCells() As String = Split(sLine, vbTab)
+            For Each sCell As String In sCells
                 If DGVColumnIndex > oDGV.ColumnCount - 1 Then
                     If Me._AutoAddColumn Then
                         ' New columns get an empty name and header; ColumnAdded numbers them when
@@ -296,7 +296,7 @@ Public Class DataGridViewEx
                 End If
                 If bSelection And SelectionCell.Col < DGVColumnIndex Then Exit For
                 With oDGV.Item(DGVColumnIndex, DGVRowIndex)
-                    .Value = String4
+                    .Value = sCell
                     ' Only sets this cell's flag, so pasted cells join any existing selection.
                     .Selected = bSelected
                 End With
@@ -371,7 +371,7 @@ Public Class DataGridViewEx
     ''' Clears the selection, selects one cell and focuses the grid. Any error, such as an index out
     ''' of range, is swallowed.
     ''' </summary>
-    Private Sub DGV_SelectForcus(ByVal oDGV As DataGridView, ByVal ColumnIndex As Integer, ByVal RowIndex As Integer)
+    Private Sub DGV_SelectFocus(ByVal oDGV As DataGridView, ByVal ColumnIndex As Integer, ByVal RowIndex As Integer)
         Try
             With oDGV
                 For Each oCell As DataGridViewCell In .SelectedCells
