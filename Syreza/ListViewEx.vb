@@ -182,7 +182,7 @@ Public Class ListViewEx
     ''' Handles DragOver, so the effect is set on every move. With file drop off, the effect is left
     ''' unchanged.
     ''' </summary>
-    Private Sub ListViewEx_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragOver
+    Private Sub ListViewEx_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragOver
 
         If Me._FileDrop Then
 
@@ -231,9 +231,7 @@ Public Class ListViewEx
     ''' </summary>
     Public Function SelectedIndex() As Integer
 
-        Dim index As Integer = LV_SelectedIndex(Me)
-
-        Return index
+        Return LV_SelectedIndex(Me)
 
     End Function
 

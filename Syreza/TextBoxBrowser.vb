@@ -262,25 +262,25 @@ Public Class TextBoxBrowser
 
     Private Sub btnBrowser_Click(sender As Object, e As System.EventArgs) Handles btnBrowser.Click
         Try
-            Dim bPath As String = ""
+            Dim sPath As String = ""
 
             If My.Computer.FileSystem.FileExists(txtPath.Text) Then
-                bPath = My.Computer.FileSystem.GetParentPath(txtPath.Text)
+                sPath = My.Computer.FileSystem.GetParentPath(txtPath.Text)
             Else
                 If My.Computer.FileSystem.DirectoryExists(txtPath.Text) Then
-                    bPath = txtPath.Text
+                    sPath = txtPath.Text
                 End If
             End If
 
             ' Empty or missing paths fall back to DialogInitDir. For example, "C:\data\a.txt"
             ' opens in "C:\data", and an existing folder opens itself.
-            If Not My.Computer.FileSystem.DirectoryExists(bPath) Then
-                bPath = _DialogInitDir
+            If Not My.Computer.FileSystem.DirectoryExists(sPath) Then
+                sPath = _DialogInitDir
             End If
 
             If _DropType = tDrop.File Then
                 With OpenFileDialog1
-                    .InitialDirectory = bPath
+                    .InitialDirectory = sPath
                     ' Cleared so the designer default "OpenFileDialog1" is not offered as the file
                     ' name.
                     .FileName = ""
@@ -296,7 +296,7 @@ Public Class TextBoxBrowser
                 With FolderBrowserDialog1
                     ' FolderBrowserDialog uses SelectedPath as its starting folder, since it has
                     ' no InitialDirectory.
-                    .SelectedPath = bPath
+                    .SelectedPath = sPath
                     .Description = _FolderDialogTitle
                     If .ShowDialog = Windows.Forms.DialogResult.OK Then
                         txtPath.Text = .SelectedPath

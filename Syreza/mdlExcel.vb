@@ -100,22 +100,22 @@ Module mdlExcel
     End Sub
 
     Public Function XLS_Last_Cell(ByVal oSheet As Object, ByRef iCol As Integer, ByRef iRow As Integer) As Boolean
-        Dim oxlUsed As Object = Nothing, Cell As Object = Nothing, oxlCells As Object = Nothing
+        Dim oxlUsed As Object = Nothing, oxlRow As Object = Nothing, oxlColumn As Object = Nothing
         XLS_Last_Cell = False
         Try
             ' UsedRange need not start at A1, so Row and Column are sheet positions, not counts.
             oxlUsed = oSheet.UsedRange
             With oxlUsed
-                Cell = .Rows(.Rows.Count)
+                oxlRow = .Rows(.Rows.Count)
             End With
-            iRow = Cell.Row
+            iRow = oxlRow.Row
             With oxlUsed
-                oxlCells = .Columns(.Columns.Count)
+                oxlColumn = .Columns(.Columns.Count)
             End With
-            iCol = oxlCells.Column
+            iCol = oxlColumn.Column
         Finally
-            MRComObject(oxlCells)
-            MRComObject(Cell)
+            MRComObject(oxlColumn)
+            MRComObject(oxlRow)
             MRComObject(oxlUsed)
         End Try
         XLS_Last_Cell = True
@@ -124,16 +124,16 @@ Module mdlExcel
     Public Function XLS_Get_Address(ByVal iRow As Integer, ByVal iCol As Integer) As String
         XLS_Get_Address = ""
         Dim sColumn = ""
-        Dim sRow = ""
+        Dim sPrefix = ""
 
         ' For example, iCol 28 gives (27 Mod 26) = 1, so "B", and iExact = 1 gives "A", so row 5
         ' becomes "AB5".
         sColumn = Chr(((iCol - 1) Mod 26) + 65)
         Dim iExact As Integer = (iCol - 1) \ 26
         If iExact > 0 Then
-            sRow = Chr(((iExact - 1) Mod 26) + 65)
+            sPrefix = Chr(((iExact - 1) Mod 26) + 65)
         End If
-        XLS_Get_Address = sRow + sColumn + iRow.ToString
+        XLS_Get_Address = sPrefix + sColumn + iRow.ToString
     End Function
 
     ''' <summary>
