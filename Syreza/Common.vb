@@ -17,7 +17,6 @@ Module Common
         ' Assigning to the function name starts from an empty list. A path that is neither a
         ' folder nor a file therefore yields an empty list, not Nothing.
         FS_FileList = New System.Collections.Generic.List(Of String)
-		Dim flLs As System.Collections.Generic.List(Of String) = Nothing
         Try
 
 
@@ -48,12 +47,12 @@ Module Common
                 Else
                     '拡張子が指定されていたら
 
-                    For Each iLoop1 In sExten
+                    For Each sExt In sExten
 
                         ' For a single file, only patterns with exactly one dot are used. "*.sql"
                         ' splits to {"*", "sql"}, while "*.tar.gz" is skipped. The part before the
                         ' dot is ignored, so "a.sql" matches any .sql file.
-                        Dim sSplit() As String = Split(iLoop1, ".")
+                        Dim sSplit() As String = Split(sExt, ".")
                         If sSplit.Length = 2 Then
 
                             ' The comparison ignores case, so ".SQL" matches "*.sql".
@@ -72,15 +71,10 @@ Module Common
 
             End If
 
-            flLs = FS_FileList
-
         Catch ex As Exception
             ' A search that fails (an unreadable subfolder, an invalid pattern) gives the files
             ' listed before the error, not Nothing.
-            flLs = FS_FileList
         End Try
-
-        Return flLs
 
     End Function
 

@@ -63,7 +63,6 @@ Public Class TextBoxEx
             Return _FormatPattern
         End Get
         Set(ByVal Value As String)
-            Dim ex As Exception
             ' The stored value becomes the expanded pattern, so the getter returns the expansion,
             ' not the text that was set. An empty value or an invalid expression leaves oRegExp as
             ' Nothing, which removes all restriction.
@@ -75,7 +74,7 @@ Public Class TextBoxEx
                     _FormatPattern = Replace_FormatPattern(_FormatPattern)
                     _IsFormatPattern = True
                     oRegExp = New Regex(_FormatPattern, RegexOptions.Compiled)
-                Catch ex
+                Catch ex As Exception
                     _IsFormatPattern = False
                 End Try
             End If
@@ -181,7 +180,7 @@ Public Class TextBoxEx
                 ch = LCase(ch)
         End Select
         If Not (oRegExp Is Nothing) Then
-            If oRegExp.Match(CStr(ch)).Success.Equals(False) Then ch = Chr(0)
+            If Not oRegExp.Match(ch).Success Then ch = Chr(0)
         End If
 
         Return ch
