@@ -9,7 +9,7 @@ Module mdlFileSystem
     Public Function FS_Get_CommandLineArgs(ByVal sCommandLineArgs As System.Collections.ObjectModel.ReadOnlyCollection(Of String), _
                                             ByVal sExtention() As String) As String()
 
-        Dim sdwnRtn As String() = Nothing
+        Dim sResult As String() = Nothing
         Dim sFileName As String = Nothing
 
         Try
@@ -31,7 +31,7 @@ Module mdlFileSystem
                 ' With no arguments or no matching files the result is Nothing, never an empty
                 ' array.
                 If sRtn.Count > 0 Then
-                    sdwnRtn = sRtn.ToArray
+                    sResult = sRtn.ToArray
                 End If
             End If
 
@@ -39,7 +39,7 @@ Module mdlFileSystem
 
         End Try
 
-        Return sdwnRtn
+        Return sResult
 
     End Function
 
@@ -51,21 +51,21 @@ Module mdlFileSystem
     Public Function FS_ParentPath(ByVal sPath As String) As String
 
         Dim sParPath As String = ""
-        Dim bExtyst As Boolean
+        Dim bExist As Boolean
 
         Try
-            bExtyst = False
+            bExist = False
             ' Only a path that exists, as a file or a folder, gets a parent. Anything else returns
             ' "".
             If FS_FileExists(sPath) = True Then
-                bExtyst = True
+                bExist = True
 
             ElseIf FS_DirectoryExists(sPath) = True Then
-                bExtyst = True
+                bExist = True
 
             End If
 
-            If bExtyst = True Then
+            If bExist = True Then
                 sParPath = My.Computer.FileSystem.GetParentPath(sPath)
 
             End If
@@ -145,7 +145,7 @@ Module mdlFileSystem
                                 Optional ByVal sExten As String() = Nothing) As List(Of String)
 
         Dim sRtn As New List(Of String)
-        Dim sdwnRtn As List(Of String) = Nothing
+        Dim sResult As List(Of String) = Nothing
 
         Try
             Dim iSerOpt As FileIO.SearchOption
@@ -197,13 +197,13 @@ Module mdlFileSystem
 
             ' A path that is neither a folder nor a file gives an empty list. Nothing is returned
             ' only when an exception occurs.
-            sdwnRtn = sRtn
+            sResult = sRtn
 
         Catch oErr As Exception
 
         End Try
 
-        Return sdwnRtn
+        Return sResult
 
     End Function
 
@@ -421,7 +421,7 @@ Module mdlFileSystem
     '   引数: sPath                                 : パス
     '   戻値: String                                : ファイル拡張子
     '----------------------------------------------------------------------------
-    Public Function FS_FileExtension(ByVal sPath As String, Optional ByVal bDod As Boolean = True) As String
+    Public Function FS_FileExtension(ByVal sPath As String, Optional ByVal bDot As Boolean = True) As String
 
         Dim sExtn As String = ""
         Dim sFilextn As String = ""
@@ -431,7 +431,7 @@ Module mdlFileSystem
             If FS_FileExists(sPath) = True Then
                 sFilextn = My.Computer.FileSystem.GetFileInfo(sPath).Extension
 
-                If bDod = False Then
+                If bDot = False Then
                     ' This drops the leading dot, so ".csv" becomes "csv". A file with no
                     ' extension stays "".
                     If sFilextn.Length > 0 Then sFilextn = sFilextn.Substring(1)
@@ -569,7 +569,7 @@ Module mdlFileSystem
     Public Function FS_CheckSaveFile(ByVal sPath As String, Optional ByVal sFilter As String = "すべてのファイル|*.*") As String
 
         Dim sRtn As String = ""
-        Dim dwnRes As DialogResult
+        Dim dlgRes As DialogResult
 
         ' A file that does not exist yet is returned without asking.
         If My.Computer.FileSystem.FileExists(sPath) = False Then
@@ -577,17 +577,17 @@ Module mdlFileSystem
             Return sRtn
         End If
 
-        dwnRes = MessageBox.Show(sPath & " は既に存在しています。" & ControlChars.CrLf & _
+        dlgRes = MessageBox.Show(sPath & " は既に存在しています。" & ControlChars.CrLf & _
                                 "上書きしますか？" _
                                 , "ファイルの保存" _
                                 , MessageBoxButtons.YesNoCancel _
                                 , MessageBoxIcon.Exclamation)
 
         ' Yes keeps the same path, so the caller overwrites the existing file.
-        If dwnRes = DialogResult.Yes Then
+        If dlgRes = DialogResult.Yes Then
             sRtn = sPath
 
-        ElseIf dwnRes = DialogResult.No Then
+        ElseIf dlgRes = DialogResult.No Then
             Dim ofd As New SaveFileDialog
             With ofd 'SaveFileDialog のプロパティを設定します。
                 ' The dialog opens in the same folder with the same name, so the user only has to
