@@ -320,7 +320,6 @@ Module mdlOracle
     Public Function Oracle_GetTableColumn(ByVal oOracleDB As Object, ByVal sTableName As String, ByRef lColumn As List(Of String)) As Boolean
         Dim oOracle As Object = Nothing
         Dim sSql As StringBuilder
-        Dim iCount As Integer
 
         Try
             sSql = New StringBuilder
@@ -342,11 +341,9 @@ Module mdlOracle
                 Return False
             End If
 
-            iCount = 1
             While oOracle.EOF = False
                 lColumn.Add(IsNothingEx(oOracle.Fields("COLUMNNAME").Value, ""))
                 oOracle.MoveNext()
-                iCount = iCount + 1
             End While
 
             oOracle.Close()

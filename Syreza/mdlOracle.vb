@@ -344,7 +344,6 @@ Public Module mdlOracle
 
         Dim oADO As Object = Nothing
         Dim sSQL As Text.StringBuilder
-        Dim iCnt As Integer
 
         Try
 
@@ -370,13 +369,10 @@ Public Module mdlOracle
                 Exit Try
             End If
 
-            iCnt = 1
             While oADO.EOF = False
 
                 lColumn.Add(IsNothingEx(oADO.Fields("COLUMNNAME").Value, ""))
                 oADO.MoveNext()
-
-                iCnt = iCnt + 1
             End While
 
             oADO.Close()
