@@ -230,9 +230,9 @@ Public Class DataGridViewEx
     ''' <param name="sText"></param>
     ''' <param name="bSelection"></param>
     Private Sub DGV_Paste(ByVal oDGV As DataGridView, _
-                          Optional ByVal sText As String = "", _
-                          Optional ByVal bSelection As Boolean = False, _
-                          Optional ByVal bSelected As Boolean = True)
+                           Optional ByVal sText As String = "", _
+                           Optional ByVal bSelection As Boolean = False, _
+                           Optional ByVal bSelected As Boolean = True)
         Dim sPaste As String = sText
         If sPaste = "" Then sPaste = Clipboard.GetText
 
